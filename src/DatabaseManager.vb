@@ -301,7 +301,7 @@ Public Class PostgresDatabaseConnection
 
 				i = 0
 				For Each additionalField As KeyValuePair(Of String, String) In additionalFields
-					dbParameter = command.Parameters.AddWithValue(String.Format("?additional{0}", i), _
+					dbParameter = command.Parameters.AddWithValue(String.Format(":additional{0}", i), _
 							additionalField.Value)
 					i += 1
 				Next
@@ -647,5 +647,104 @@ Public Class MatchingServerConnection
 		_address = address
 		_clientPort = clientPort
 		_adminPort = adminPort
+	End Sub
+End Class
+
+''' <summary>
+''' One template of the local database: its id and the bytes of the saved NTemplate.
+''' </summary>
+Public Class Record
+	Public Property Id() As String
+	Public Property Template() As Byte()
+
+	''' <summary>
+	''' For XmlSerializer only.
+	''' </summary>
+	Public Sub New()
+	End Sub
+
+	Public Sub New(ByVal id As String, ByVal template() As Byte)
+		Me.Id = id
+		Me.Template = template
+	End Sub
+End Class
+
+''' <summary>
+''' The local template database: a list of records kept in an XML file. Every change is saved at
+''' once to the file it was loaded from.
+''' </summary>
+Public Class Database
+	Private ReadOnly _records As List(Of Record)
+	Private ReadOnly _path As String
+
+	Private Sub New(ByVal path As String, ByVal records As List(Of Record))
+		_path = path
+		_records = records
+	End Sub
+
+	''' <summary>
+	''' The file beside the program's user settings (the folder SampleSettingsProvider uses).
+	''' </summary>
+	Public Shared ReadOnly Property DefaultPath() As String
+		Get
+			Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), GetType(Database).Namespace.Split("."c)(0), GetType(Database).Assembly.GetName().Name, "LocalDatabase.xml")
+		End Get
+	End Property
+
+	''' <summary>
+	''' A missing file gives an empty database that will be saved to that path.
+	''' </summary>
+	Public Shared Function Load(ByVal path As String) As Database
+		If Not File.Exists(path) Then Return New Database(path, New List(Of Record)())
+		Using stream As FileStream = File.OpenRead(path)
+			Return New Database(path, DirectCast(New XmlSerializer(GetType(List(Of Record))).Deserialize(stream), List(Of Record)))
+		End Using
+	End Function
+
+	Public Sub Save(ByVal path As String)
+		Directory.CreateDirectory(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(path)))
+		Using stream As FileStream = File.Create(path)
+			Dim serializer As New XmlSerializer(GetType(List(Of Record)))
+			serializer.Serialize(stream, _records)
+		End Using
+	End Sub
+
+	''' <summary>
+	''' The record with this id, or Nothing when there is none.
+	''' </summary>
+	Public Function Records(ByVal id As String) As Record
+		Return _records.Find(Function(r) r.Id = id)
+	End Function
+
+	Public ReadOnly Property Ids() As IEnumerable(Of String)
+		Get
+			Return _records.Select(Function(r) r.Id)
+		End Get
+	End Property
+
+	''' <summary>
+	''' Adds the record and saves the database; an id already present is an error.
+	''' </summary>
+	Public Sub Add(ByVal record As Record)
+		If Records(record.Id) IsNot Nothing Then
+			Throw New Exception(String.Format("Record with specified id ({0}) already exists in the local database.", record.Id))
+		End If
+		_records.Add(record)
+		Save(_path)
+	End Sub
+End Class
+
+''' <summary>
+''' One hit of a local identification. Details may be Nothing.
+''' </summary>
+Public Class MatchingResult
+	Public ReadOnly Property RecordId() As String
+	Public ReadOnly Property Score() As Integer
+	Public ReadOnly Property Details() As NMatchingDetails
+
+	Public Sub New(ByVal recordId As String, ByVal score As Integer, ByVal details As NMatchingDetails)
+		Me.RecordId = recordId
+		Me.Score = score
+		Me.Details = details
 	End Sub
 End Class

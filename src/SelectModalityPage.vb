@@ -133,6 +133,7 @@ Public Partial Class SelectModalityPage
 		' Native templates are read as raw bytes, and the file extension is not checked beyond
 		' this filter.
 		openTemplateDialog.Filter = "Template (*.dat;*.data)|*.dat;*.data| All files (*.*) | *.*"
+		EnableControls()
 
 	End Sub
 

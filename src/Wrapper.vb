@@ -26,4 +26,14 @@ Public Class Wrapper(Of wrapperType)
 	Public Overrides Function GetHashCode() As Integer
 		Return _value.GetHashCode()
 	End Function
+
+	''' <summary>
+	''' Equal to a Wrapper with an equal value and to a raw value equal to the wrapped one, so
+	''' that list controls find an item by either.
+	''' </summary>
+	Public Overrides Function Equals(ByVal obj As Object) As Boolean
+		Dim other As Wrapper(Of wrapperType) = TryCast(obj, Wrapper(Of wrapperType))
+		If other IsNot Nothing Then Return Object.Equals(_value, other._value)
+		Return Object.Equals(_value, obj)
+	End Function
 End Class

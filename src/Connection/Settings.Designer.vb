@@ -185,6 +185,7 @@ Namespace Connection
         Public Overrides Property Item(ByVal propertyName As String) As Object
             Get
                 If SampleSettingsProvider.IsMonoRuntime Then
+                    Dim loaded As Object = MyBase.Item(propertyName) ' Mono loads the stored values only in the base getter.
                     Dim prop As System.Configuration.SettingsPropertyValue = PropertyValues(propertyName)
                     If prop.PropertyValue Is Nothing Then Throw New NullReferenceException
                 End If

@@ -176,6 +176,7 @@ Namespace Faces
 		Default Public Overrides Property Item(propertyName As String) As Object
 			Get
 				If SampleSettingsProvider.IsMonoRuntime Then
+					Dim loaded As Object = MyBase.Item(propertyName) ' Mono loads the stored values only in the base getter.
 					Dim propertyValue As SettingsPropertyValue = PropertyValues(propertyName)
 					If propertyValue.PropertyValue Is Nothing Then
 						Throw New NullReferenceException()

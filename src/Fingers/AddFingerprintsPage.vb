@@ -1155,6 +1155,14 @@ Partial Public Class AddFingerprintsPage
 	End Sub
 
 	''' <summary>
+	''' Ends the scanner's capture in progress. The worker gets a Canceled status and goes on with
+	''' the finger that is now current, or stops when cancellation is pending.
+	''' </summary>
+	Private Sub CancelImageCapture()
+		_selectedDevice.Cancel()
+	End Sub
+
+	''' <summary>
 	''' The single unknown-finger scenarios use bwCaptureUnknown and no scan list. All other
 	''' scenarios start a new scan list on the first non-amputated entry. PrepareForCapturing must
 	''' run before the worker starts so that _isCapturing and the preview handler are already in

@@ -315,9 +315,9 @@ Partial Public Class FingerSelector
 
 		Private xmlDraw As Boolean
 
-		Private groups As List(Of SvgGroup)
+		Private groups As New List(Of SvgGroup)()
 		Private current As SvgGroup
-		Private items As Dictionary(Of PositionEx, SvgElement)
+		Private items As New Dictionary(Of PositionEx, SvgElement)()
 		Private fliped As Boolean
 		Private originalSize As SizeF
 		Private beginUpdateCnt As Integer
@@ -377,7 +377,7 @@ Partial Public Class FingerSelector
 			Return New PointF((ClientSize.Width / scale - originalSize.Width) / 2, (ClientSize.Height / scale - originalSize.Height) / 2)
 		End Function
 
-		Private Sub HandComponent_Paint(ByVal sender As Object, ByVal e As PaintEventArgs)
+		Private Sub HandComponent_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
 			If xmlDraw Then
 				Dim g As Graphics = e.Graphics
 				g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
@@ -571,6 +571,8 @@ Partial Public Class FingerSelector
 						ProcessGroup(xml)
 					ElseIf xml.Name = "path" Then
 						ProcessPath(xml)
+					ElseIf xml.Name = "svg" Then
+						originalSize = New SizeF(Single.Parse(xml.GetAttribute("width"), System.Globalization.CultureInfo.InvariantCulture), Single.Parse(xml.GetAttribute("height"), System.Globalization.CultureInfo.InvariantCulture))
 					End If
 				End If
 			Loop
@@ -1754,6 +1756,38 @@ Partial Public Class FingerSelector
 		If bestFit <> PositionEx.Unknown Then
 			FingerMouseEnter(bestFit, hand)
 			prev.Add(bestFit)
+		End If
+	End Sub
+
+	''' <summary>
+	''' Picks the shape under the click as MouseMove does, but a slap wins over its per-finger
+	''' shapes, which only name the inner finger. The thumb of a slap has no slap shape of its own,
+	''' so ThumbEx counts when nothing else is hit. In palm mode a right click brings the next
+	''' overlapping palm area forward.
+	''' </summary>
+	Private Sub HandComponent_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+		Dim hand As HandComponent = TryCast(sender, HandComponent)
+		Dim all As List(Of PositionEx) = hand.HitTest(e.Location)
+		Dim hit As List(Of PositionEx) = FilterPositions(all, True)
+		If hit.Count = 0 Then hit = FilterPositions(all, False)
+		If _mode = SelectorCtrlMode.Palms Then
+			SortPalmPositions(hit)
+			If e.Button = MouseButtons.Right AndAlso hit.Count > 1 Then
+				_favoredPosition = hit(1)
+				SortPalmPositions(hit)
+				HandComponent_MouseMove(sender, e)
+			End If
+		End If
+		Dim bestFit As PositionEx = ChooseBestFit(hit)
+		If bestFit = PositionEx.Unknown Then Return
+		Dim f As Finger = GetFinger(hand, bestFit)
+		If f Is Nothing Then Return
+		If _autoClicks AndAlso e.Button = MouseButtons.Left Then f.Selected = Not f.Selected
+		Dim inner As PositionEx = all.Find(AddressOf IsPositionEx)
+		If TypeOf f Is MultiFinger AndAlso inner <> PositionEx.Unknown Then
+			RaiseEvent PositionMouseClick(Me, New FingerEvent(f, hand.ParsePosition(inner), e))
+		Else
+			RaiseEvent PositionMouseClick(Me, New FingerEvent(f, e))
 		End If
 	End Sub
 

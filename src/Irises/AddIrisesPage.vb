@@ -537,6 +537,13 @@ Partial Public Class AddIrisesPage
             FinishCapturing()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Aborts the scanner capture the worker is waiting on.
+    ''' </summary>
+    Private Sub CancelImageCapturing()
+        If selected IsNot Nothing Then selected.Cancel()
+    End Sub
 #End Region
 
     Private Function Extract(context As ExtractTaskContext) As RunWorkerCompletedEventArgs

@@ -133,6 +133,7 @@ Namespace Irises
         Public Overrides Default Property Item(ByVal propertyName As String) As Object
             Get
                 If SampleSettingsProvider.IsMonoRuntime Then
+                    Dim loaded As Object = MyBase.Item(propertyName) ' Mono loads the stored values only in the base getter.
                     Dim val As Global.System.Configuration.SettingsPropertyValue = Me.PropertyValues(propertyName)
                     If val.PropertyValue Is Nothing Then
                         Throw New Global.System.NullReferenceException

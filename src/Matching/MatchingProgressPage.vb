@@ -35,6 +35,38 @@ Partial Public Class MatchingProgressPage
         End If
     End Sub
 
+    ''' <summary>
+    ''' Identifies WizardData.Template against the local database or through the matching server,
+    ''' showing the progress; an error goes to WizardData.ErrorMessage. The wizard always moves on.
+    ''' </summary>
+    Private Sub IdentificationThread()
+        Try
+            If WizardData.UseLocalDb Then
+                WizardData.LocalMatchingResults = LocalMatcher.Instance.Identify(WizardData.Template, WizardData.LocalDatabase, AddressOf IdentificationProgressChanged)
+            Else
+                Dim s As Settings = Settings.Default
+                Dim task As ClusterClient.MatchingTask
+                Using matcher As New NMatcher()
+                    Tools.LoadMatcherSettings(matcher)
+                    Fingers.Tools.LoadMatcherSettings(matcher)
+                    Faces.Tools.LoadMatcherSettings(matcher)
+                    Irises.Tools.LoadMatcherSettings(matcher)
+                    Palms.Tools.LoadMatcherSettings(matcher)
+                    Voices.Tools.LoadMatcherSettings(matcher)
+                    task = ClusterClient.Instance.StartMatchingTask(WizardData.Template.Save().ToByteArray(), s.Query, s.TaskMode, New Neurotec.Cluster.MatchingParameters(matcher), If(s.UseResultsLimit, s.ResultsLimit, 0))
+                End Using
+                AddHandler ClusterClient.Instance.IdentificationProgressChanged, AddressOf IdentificationProgressChanged
+                ClusterClient.Instance.WaitMatchingTaskResult(task)
+                WizardData.ClusterTask = task
+                RemoveHandler ClusterClient.Instance.IdentificationProgressChanged, AddressOf IdentificationProgressChanged
+            End If
+        Catch ex As Exception
+            WizardData.ErrorMessage = ex.Message
+        Finally
+            IdentificationFinished()
+        End Try
+    End Sub
+
     Private Sub Cancel()
         ' Only the local matcher is cancelled; when UseLocalDb is False this does nothing.
         If WizardData.UseLocalDb Then

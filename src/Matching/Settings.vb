@@ -117,6 +117,7 @@ Friend NotInheritable Class Settings
     Default Public Overrides Property Item(propertyName As String) As Object
         Get
             If SampleSettingsProvider.IsMonoRuntime Then
+                Dim loaded As Object = MyBase.Item(propertyName) ' Mono loads the stored values only in the base getter.
                 Dim value As SettingsPropertyValue = Me.PropertyValues(propertyName)
                 If value.PropertyValue Is Nothing Then
                     Throw New NullReferenceException()

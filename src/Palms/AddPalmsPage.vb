@@ -340,6 +340,21 @@ Partial Public Class AddPalmsPage
         palmList.SelectedIndex = palmList.RecordCount - 1
     End Sub
 
+    ''' <summary>
+    ''' Does nothing unless a scanner capture runs. Messages are pumped while waiting so that
+    ''' the worker's calls to the UI thread can finish.
+    ''' </summary>
+    Private Sub CancelCapturing()
+        If Not _isCapturing Then Return
+        bwCapture.CancelAsync()
+        _selectedScanner.Cancel()
+        While bwCapture.IsBusy
+            Application.DoEvents()
+        End While
+        RemoveHandler _selectedScanner.Preview, AddressOf scanner_Preview
+        FinishCapturing()
+    End Sub
+
     Private Sub btnCapture_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCapture.Click
         If Me._isCapturing Then
             CancelCapturing()

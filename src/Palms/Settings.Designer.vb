@@ -126,6 +126,7 @@ Friend NotInheritable Class Settings
     Public Overrides Property Item(ByVal propertyName As String) As Object
         Get
             If SampleSettingsProvider.IsMonoRuntime = True Then
+                Dim loaded As Object = MyBase.Item(propertyName) ' Mono loads the stored values only in the base getter.
                 Dim prop As System.Configuration.SettingsPropertyValue = Me.PropertyValues(propertyName)
                 If prop.PropertyValue Is Nothing Then
                     Throw New NullReferenceException()

@@ -83,6 +83,7 @@ Namespace Voices
 		Default Public Overrides Property Item(ByVal propertyName As String) As Object
 			Get
 				If SampleSettingsProvider.IsMonoRuntime Then
+					Dim loaded As Object = MyBase.Item(propertyName) ' Mono loads the stored values only in the base getter.
 					Dim value As SettingsPropertyValue = PropertyValues(propertyName)
 					If value.PropertyValue Is Nothing Then
 						Throw New NullReferenceException()

@@ -59,11 +59,15 @@ Class Tools
 
 	Public Shared Sub LoadMatcherSettings(ByVal matcher As NMatcher)
 		Dim defaults As Settings = Settings.Default
+		Try
+			matcher.VoicesUniquePhrasesOnly = defaults.MatcherUniquePhrasesOnly
+		Catch
+		End Try
 	End Sub
 
 	Public Shared Sub SaveMatcherSettings(ByVal matcher As NMatcher)
 		Dim defaults As Settings = Settings.Default
-
+		defaults.MatcherUniquePhrasesOnly = matcher.VoicesUniquePhrasesOnly
 
 		defaults.Save()
 	End Sub
