@@ -1,7 +1,6 @@
 Imports System.Collections.Specialized
 Imports System.Configuration
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' Keeps the user-scoped settings in one XML file per user. The Settings classes register it
@@ -40,15 +39,14 @@ Public Class SampleSettingsProvider
 	End Property
 
 	''' <summary>
-	''' The settings file: the company folder (the assembly's company, else the first part of the
-	''' namespace) when Location asks for it, then the product folder.
+	''' The settings file: the company folder (the first part of the namespace) when Location asks
+	''' for it, then the product folder.
 	''' </summary>
 	Private ReadOnly Property SettingsFile() As String
 		Get
 			Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
 			If (Location And UserConfigLocationOption.Company_Product) = UserConfigLocationOption.Company_Product Then
-				Dim company As AssemblyCompanyAttribute = CType(Attribute.GetCustomAttribute(GetType(SampleSettingsProvider).Assembly, GetType(AssemblyCompanyAttribute)), AssemblyCompanyAttribute)
-				folder = Path.Combine(folder, If(company IsNot Nothing, company.Company, GetType(SampleSettingsProvider).Namespace.Split("."c)(0)))
+				folder = Path.Combine(folder, GetType(SampleSettingsProvider).Namespace.Split("."c)(0))
 			End If
 			Return Path.Combine(folder, ApplicationName, FileName)
 		End Get

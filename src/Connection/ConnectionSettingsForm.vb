@@ -21,10 +21,10 @@ Namespace Connection
 			nudAdminPort.Value = ReadPort(Function() _settings.MatcherAdminPort, DefaultAdminPort)
 			cbDatabaseType.SelectedItem = _settings.DBConnectionType
 			If cbDatabaseType.SelectedIndex < 0 Then cbDatabaseType.SelectedIndex = 0
-			tbDBServer.Text = _settings.DBServer
-			tbDBName.Text = _settings.DBName
-			tbDBUserId.Text = _settings.DBUserId
-			tbDBPassword.Text = _settings.DBPassword
+			' Stored values replace the type's defaults unless they are empty.
+			For Each field As KeyValuePair(Of TextBox, String) In New Dictionary(Of TextBox, String) From {{tbDBServer, _settings.DBServer}, {tbDBName, _settings.DBName}, {tbDBUserId, _settings.DBUserId}, {tbDBPassword, _settings.DBPassword}}
+				If Not String.IsNullOrEmpty(field.Value) Then field.Key.Text = field.Value
+			Next
 			cbTable.Text = _settings.DBTable
 			cbIdColumn.Text = _settings.DBIDField
 			cbTemplateColumn.Text = _settings.DBTemplateField
@@ -141,7 +141,11 @@ Namespace Connection
 			Next
 		End Sub
 
-		Private Sub cbTable_DropDown(ByVal sender As Object, ByVal e As EventArgs) Handles cbTable.DropDown
+		''' <summary>
+		''' Lists the database's tables whenever the field is entered, so the list is filled before
+		''' it opens; the columns below likewise list the columns of the table named.
+		''' </summary>
+		Private Sub cbTable_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles cbTable.Enter
 			Try
 				ListItems(cbTable, CreateDatabaseConnection().GetTables())
 			Catch ex As Exception
@@ -149,7 +153,7 @@ Namespace Connection
 			End Try
 		End Sub
 
-		Private Sub cbColumn_DropDown(ByVal sender As Object, ByVal e As EventArgs) Handles cbIdColumn.DropDown, cbTemplateColumn.DropDown, cbHashColumn.DropDown
+		Private Sub cbColumn_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles cbIdColumn.Enter, cbTemplateColumn.Enter, cbHashColumn.Enter
 			Try
 				ListItems(CType(sender, ComboBox), CreateDatabaseConnection().GetColumns(cbTable.Text))
 			Catch ex As Exception

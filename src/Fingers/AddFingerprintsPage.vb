@@ -815,7 +815,7 @@ Partial Public Class AddFingerprintsPage
 			cbScanners.Enabled = True
 			If Not hasScanner Then
 				_unpluged = True
-				toolTipScanner.Show("No scanner was selected. Please select scanner or other source type", Me, cbScanners.Left, cbScanners.Top - 35)
+				If IsHandleCreated Then toolTipScanner.Show("No scanner was selected. Please select scanner or other source type", Me, cbScanners.Left, cbScanners.Top - 35)
 				gbOptions.Enabled = False
 				btnCapture.Enabled = False
 			Else
@@ -1223,7 +1223,8 @@ Partial Public Class AddFingerprintsPage
 				If Not IsFlagsSet(_currentScenario, Scenario.UnknownFingers) Then
 					context.Position = currentFinger.Position
 					context.MissingPositions = currentFinger.MissingPositions
-					LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context)
+					Dim extraction As RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context)
+					If extraction.Error IsNot Nothing Then Throw extraction.Error
 					Dim rec As FingerRecord = SetRecordFromContext(context)
 					If IsDuplicate(rec, enrolledFingers) AndAlso Not Utilities.ShowQuestion("Template already contains this finger, use it anyway?") Then
 						Return
@@ -1231,7 +1232,8 @@ Partial Public Class AddFingerprintsPage
 					enrolledFingers.AddFingerRecord(rec)
 				Else
 					context.Position = NFPosition.Unknown
-					LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context)
+					Dim extraction As RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context)
+					If extraction.Error IsNot Nothing Then Throw extraction.Error
 					Dim rec As FingerRecord = New FingerRecord(context.Records(0), img, context.Image)
 
 					If IsDuplicate(rec, enrolledFingers) AndAlso Not Utilities.ShowQuestion("Template already contains this finger, use it anyway?") Then
@@ -1293,7 +1295,8 @@ Partial Public Class AddFingerprintsPage
 				.Position = NFPosition.Unknown
 			}
 			Try
-				LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context, Me)
+				Dim extraction As RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context, Me)
+				If extraction.Error IsNot Nothing Then Throw extraction.Error
 				Dim rec = New FingerRecord(context.Records(0), image, context.Image)
 				If IsDuplicate(rec, enrolledFingers) AndAlso Not Utilities.ShowQuestion("Template already contains this finger, use it anyway?") Then
 					Continue Do
@@ -1355,7 +1358,8 @@ Partial Public Class AddFingerprintsPage
 					.MissingPositions = currentFinger.MissingPositions
 				}
 				Try
-					LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context, Me)
+					Dim extraction As RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context, Me)
+					If extraction.Error IsNot Nothing Then Throw extraction.Error
 					' The record is assigned before the warnings because the duplicate check
 					' against enrolledFingers reads currentFinger.Record. It is cleared again if
 					' the user declines.

@@ -440,7 +440,8 @@ Partial Public Class AddIrisesPage
 
                     context.Image = Utilities.ConvertImage(iris)
                     context.Position = current.Position
-                    Extract(context)
+                    Dim res As RunWorkerCompletedEventArgs = Extract(context)
+                    If res.Error IsNot Nothing Then Throw res.Error
                     current.Record = New IrisRecord(context.Record, context.SegmentationDetails, context.Image)
 
                     Dim other As IrisView = GetOther(current)

@@ -19,7 +19,7 @@ Namespace LatentFingerprints
 			Me.btnOk = New System.Windows.Forms.Button()
 			Me.btnExtract = New System.Windows.Forms.Button()
 			Me.btnStretch = New System.Windows.Forms.Button()
-			Me.btnInvert = New System.Windows.Forms.Button()
+			Me.btnRotate = New System.Windows.Forms.Button()
 			Me.panelButtons.SuspendLayout()
 			Me.SuspendLayout()
 			'
@@ -35,7 +35,7 @@ Namespace LatentFingerprints
 			Me.panelButtons.Controls.Add(Me.btnOk)
 			Me.panelButtons.Controls.Add(Me.btnExtract)
 			Me.panelButtons.Controls.Add(Me.btnStretch)
-			Me.panelButtons.Controls.Add(Me.btnInvert)
+			Me.panelButtons.Controls.Add(Me.btnRotate)
 			Me.panelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
 			Me.panelButtons.FlowDirection = System.Windows.Forms.FlowDirection.RightToLeft
 			Me.panelButtons.Name = "panelButtons"
@@ -65,10 +65,11 @@ Namespace LatentFingerprints
 			Me.btnStretch.Name = "btnStretch"
 			Me.btnStretch.Text = "Stretch contrast"
 			'
-			'btnInvert
+			'btnRotate
 			'
-			Me.btnInvert.Name = "btnInvert"
-			Me.btnInvert.Text = "Invert"
+			Me.btnRotate.AutoSize = True
+			Me.btnRotate.Name = "btnRotate"
+			Me.btnRotate.Text = "Rotate 90°"
 			'
 			'LatentFingerprintEditorForm
 			'
@@ -93,6 +94,6 @@ Namespace LatentFingerprints
 		Private btnOk As System.Windows.Forms.Button
 		Private WithEvents btnExtract As System.Windows.Forms.Button
 		Private WithEvents btnStretch As System.Windows.Forms.Button
-		Private WithEvents btnInvert As System.Windows.Forms.Button
+		Private WithEvents btnRotate As System.Windows.Forms.Button
 	End Class
 End Namespace

@@ -3,7 +3,7 @@ Imports Neurotec.Images
 
 Namespace LatentFingerprints
 	''' <summary>
-	''' Shows a fingerprint image with its template, lets the user invert the image or stretch its
+	''' Shows a fingerprint image with its template, lets the user turn the image or stretch its
 	''' contrast, and extracts the template again from the edited image. OK hands back both.
 	''' </summary>
 	Public Class LatentFingerprintEditorForm
@@ -44,12 +44,16 @@ Namespace LatentFingerprints
 		''' </summary>
 		Public Property IsPalm() As Boolean
 
-		Private Sub EditPixels(ByVal map As Func(Of Byte, Byte))
-			FingerprintImage = New NGrayscaleImage(CInt(_image.Width), CInt(_image.Height), _image.Pixels.Select(map).ToArray())
-		End Sub
-
-		Private Sub btnInvert_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnInvert.Click
-			EditPixels(Function(p) CByte(255 - p))
+		''' <summary>
+		''' Turns the image a quarter clockwise.
+		''' </summary>
+		Private Sub btnRotate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRotate.Click
+			Dim w As Integer = CInt(_image.Width), h As Integer = CInt(_image.Height), p As Byte() = _image.Pixels
+			Dim rotated(p.Length - 1) As Byte
+			For i As Integer = 0 To rotated.Length - 1
+				rotated(i) = p((h - 1 - i Mod h) * w + i \ h)
+			Next
+			FingerprintImage = New NGrayscaleImage(h, w, rotated)
 		End Sub
 
 		''' <summary>
@@ -57,7 +61,7 @@ Namespace LatentFingerprints
 		''' </summary>
 		Private Sub btnStretch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnStretch.Click
 			Dim low As Integer = _image.Pixels.Min(), high As Integer = _image.Pixels.Max()
-			If high > low Then EditPixels(Function(p) CByte((p - low) * 255 \ (high - low)))
+			If high > low Then FingerprintImage = New NGrayscaleImage(CInt(_image.Width), CInt(_image.Height), _image.Pixels.Select(Function(p) CByte((p - low) * 255 \ (high - low))).ToArray())
 		End Sub
 
 		''' <summary>

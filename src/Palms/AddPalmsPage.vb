@@ -386,6 +386,7 @@ Partial Public Class AddPalmsPage
                     ctx.Position = palmSelector.SelectedPositions(0)
                     ctx.Impression = _impression
                     Dim e2 As ComponentModel.RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf extractDoWork, ctx)
+                    If e2.Error IsNot Nothing Then Throw e2.Error
 
                     palmList.AddFingerRecord(New PalmRecord(ctx.Record, ctx.OriginalImage, ctx.Image))
                     palmList.SelectedIndex = palmList.RecordCount - 1
@@ -440,6 +441,7 @@ Partial Public Class AddPalmsPage
                 ' Me is passed here as an argument because this call is made from the worker
                 ' thread, unlike the call in the file path.
                 Dim e2 As ComponentModel.RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf extractDoWork, ctx, Me)
+                If e2.Error IsNot Nothing Then Throw e2.Error
                 palmList.AddFingerRecord(New PalmRecord(ctx.Record, ctx.OriginalImage, ctx.Image))
 
             Catch ex As Exception

@@ -60,7 +60,7 @@ Module Program
 					If request Is Nothing Then Exit Do
 					server.Handle(request, admin).Write(stream)
 				Loop
-			Catch ex As IOException
+			Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is InvalidDataException
 			End Try
 		End Using
 	End Sub

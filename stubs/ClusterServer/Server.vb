@@ -54,7 +54,8 @@ Public Class Server
 
 	''' <summary>
 	''' The answer to request: its type, a status, then the values asked for. Admin requests are
-	''' answered on the admin port only, task requests on the client port only.
+	''' answered on the admin port only, task requests on the client port only; a request that
+	''' cannot be read is answered InvalidPacket.
 	''' </summary>
 	Public Function Handle(ByVal request As Packet, ByVal admin As Boolean) As Packet
 		If admin = (request.Type >= ClusterPacketType.Task) Then Return Answer(request, ClusterStatusCode.InvalidPacket)
@@ -79,7 +80,7 @@ Public Class Server
 			SyncLock _lock
 				Return HandleLocked(request)
 			End SyncLock
-		Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is IndexOutOfRangeException
+		Catch ex As Exception
 			Return Answer(request, ClusterStatusCode.InvalidPacket)
 		End Try
 	End Function
