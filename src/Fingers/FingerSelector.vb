@@ -813,6 +813,8 @@ Partial Public Class FingerSelector
 			End If
 			Dim strPos As String = position.ToString()
 			strPos = strPos.Replace("Ex", "")
+			' Enum.ToString may give the short alias of a finger (Mono gives "Index" for IndexFinger).
+			If Array.IndexOf({"Index", "Middle", "Ring", "Little"}, strPos) >= 0 Then strPos &= "Finger"
 			' Example: IndexFingerEx on the left becomes "LeftIndexFinger". Enum.Parse throws
 			' ArgumentException when the built name is not an NFPosition member.
 			strPos = CType(IIf(isLeft, "Left", "Right"), String) + strPos
