@@ -1,6 +1,8 @@
 Imports System.Reflection
 Imports System.Drawing.Imaging
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Shared helpers for the tests: private members, message capture and generated samples.
 ''' </summary>
