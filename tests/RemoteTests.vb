@@ -339,4 +339,39 @@ Public Class RemoteTests
 		ClusterClient.Instance.EnrollTemplate("a", NewTemplate(1), Nothing)
 		Assert.Equal("a", Identify(NewTemplate(1)).results.Single().id)
 	End Sub
+
+	''' <summary>
+	''' Runs the pages as the wizard would, from the first, and returns the results page's text.
+	''' </summary>
+	Private Shared Function RunPages(ByVal scenario As WizardScenario, ByVal ParamArray pages() As WizardPage) As String
+		WizardData.Scenario = scenario
+		WizardData.ErrorMessage = ""
+		Using wizard As New WizardForm(pages)
+			wizard.Show()
+			wizard.ShowPage(0, False)
+			Assert.True(WaitFor(Function() wizard.CurrentPageNumber = pages.Length - 1))
+			Dim text As String = GetField(Of RichTextBox)(wizard.GetCurrentPage(), "rtbResults").Text
+			Utilities.MessageHandler = Function(t, c, b) DialogResult.Yes
+			wizard.Close()
+			Return text
+		End Using
+	End Function
+
+	<Fact>
+	Public Sub WizardEnrollsIdentifiesAndRefusesADuplicateThroughTheServer()
+		Connect("Accelerator")
+		WizardData.Template = New NTemplate(NewTemplate(1))
+		WizardData.TemplateId = "a"
+		WizardData.CheckForDuplicatesBeforeEnrollment = False
+		Assert.Equal("Person enrolled successfully with id=a", RunPages(WizardScenario.Enroll, New EnrollmentResultsPage()))
+
+		WizardData.TemplateId = "b"
+		WizardData.CheckForDuplicatesBeforeEnrollment = True
+		Dim refused As String = RunPages(WizardScenario.Enroll, New Matching.MatchingProgressPage(), New EnrollmentResultsPage())
+		Assert.StartsWith("Person enrollment was not completed.", refused)
+		Assert.Contains("Matched with id=a", refused)
+
+		Assert.Contains("Matched with id=a", RunPages(WizardScenario.Identify, New Matching.MatchingProgressPage(), New ResultsPage()))
+		Assert.Equal("Remote matcher doesn't support verification (1:1).", RunPages(WizardScenario.Verify, New ResultsPage()).Trim())
+	End Sub
 End Class
