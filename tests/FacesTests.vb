@@ -255,14 +255,21 @@ Friend Module CapturePageSupport
 	''' that folder, typing the name and pressing Open (the dialog's parts are those of Mono's).
 	''' </summary>
 	Public Sub AnswerFileDialog(ByVal dialog As FileDialog, ByVal file As String)
-		Directory.CreateDirectory(Folder)
-		Dim path As String = System.IO.Path.Combine(Folder, System.IO.Path.GetFileName(file))
+		' A folder of its own per answer: Mono's dialog deadlocks when Open is pressed while it
+		' still makes thumbnails of the images it lists, so it lists one file and gets time for it.
+		Dim own As String = System.IO.Path.Combine(Folder, Guid.NewGuid().ToString("N"))
+		Directory.CreateDirectory(own)
+		Dim path As String = System.IO.Path.Combine(own, System.IO.Path.GetFileName(file))
 		System.IO.File.Move(file, path)
-		dialog.InitialDirectory = Folder
+		dialog.InitialDirectory = own
+		dialog.FileName = path
 		Dim timer As New Timer() With {.Interval = 50}
+		Dim ticksShown As Integer = 0
 		Dim open As Button = GetField(Of Button)(dialog, "openSaveButton")
 		AddHandler timer.Tick, Sub()
 								   If open.FindForm() Is Nothing OrElse Not open.FindForm().Visible Then Return
+								   ticksShown += 1
+								   If ticksShown < 10 Then Return
 								   timer.Dispose()
 								   GetField(Of ComboBox)(dialog, "fileNameComboBox").Text = path
 								   open.PerformClick()
