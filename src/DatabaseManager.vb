@@ -687,7 +687,7 @@ Public Class Database
 	''' </summary>
 	Public Shared ReadOnly Property DefaultPath() As String
 		Get
-			Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), GetType(Database).Namespace.Split("."c)(0), GetType(Database).Assembly.GetName().Name, "LocalDatabase.xml")
+			Return Path.Combine(SampleSettingsProvider.GetUserFolder(GetType(Database).Assembly.GetName().Name), "LocalDatabase.xml")
 		End Get
 	End Property
 

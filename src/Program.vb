@@ -50,14 +50,18 @@ Public NotInheritable Class Program
 		Dim enrollSize, identificationSize As Neurotec.Biometrics.NleTemplateSize
 		Dim detectAll As Boolean
 		Faces.Tools.LoadExtractorSettings(enrollSize, identificationSize, detectAll)
-		If WizardData.UseLocalDb Then
-			Dim matcher As Neurotec.Biometrics.NMatcher = LocalMatcher.Instance.Matcher
-			Matching.Tools.LoadMatcherSettings(matcher)
-			Fingers.Tools.LoadMatcherSettings(matcher)
-			Faces.Tools.LoadMatcherSettings(matcher)
-			Irises.Tools.LoadMatcherSettings(matcher)
-			Palms.Tools.LoadMatcherSettings(matcher)
-			Voices.Tools.LoadMatcherSettings(matcher)
-		End If
+		If WizardData.UseLocalDb Then LoadMatcherSettings(LocalMatcher.Instance.Matcher)
+	End Sub
+
+	''' <summary>
+	''' Applies the stored general and per-modality matching settings to matcher.
+	''' </summary>
+	Friend Shared Sub LoadMatcherSettings(ByVal matcher As Neurotec.Biometrics.NMatcher)
+		Matching.Tools.LoadMatcherSettings(matcher)
+		Fingers.Tools.LoadMatcherSettings(matcher)
+		Faces.Tools.LoadMatcherSettings(matcher)
+		Irises.Tools.LoadMatcherSettings(matcher)
+		Palms.Tools.LoadMatcherSettings(matcher)
+		Voices.Tools.LoadMatcherSettings(matcher)
 	End Sub
 End Class

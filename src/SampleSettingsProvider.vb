@@ -39,16 +39,20 @@ Public Class SampleSettingsProvider
 	End Property
 
 	''' <summary>
-	''' The settings file: the company folder (the first part of the namespace) when Location asks
-	''' for it, then the product folder.
+	''' The program's folder for user data: the company folder (the first part of the namespace)
+	''' when Location asks for it, then the product folder. The local database lies there too.
 	''' </summary>
+	Friend Shared Function GetUserFolder(ByVal applicationName As String) As String
+		Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+		If (Location And UserConfigLocationOption.Company_Product) = UserConfigLocationOption.Company_Product Then
+			folder = Path.Combine(folder, GetType(SampleSettingsProvider).Namespace.Split("."c)(0))
+		End If
+		Return Path.Combine(folder, applicationName)
+	End Function
+
 	Private ReadOnly Property SettingsFile() As String
 		Get
-			Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
-			If (Location And UserConfigLocationOption.Company_Product) = UserConfigLocationOption.Company_Product Then
-				folder = Path.Combine(folder, GetType(SampleSettingsProvider).Namespace.Split("."c)(0))
-			End If
-			Return Path.Combine(folder, ApplicationName, FileName)
+			Return Path.Combine(GetUserFolder(ApplicationName), FileName)
 		End Get
 	End Property
 

@@ -52,26 +52,8 @@ Public Class FingerprintTests
 	End Sub
 
 	Private Sub LoadImage(ByVal bmp As Bitmap)
-		Answer(Ctl(Of OpenFileDialog)("openFileDialog"), SaveTemp(bmp))
+		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), SaveTemp(bmp))
 		Click(Ctl(Of Button)("btnLoadImage"))
-	End Sub
-
-	''' <summary>
-	''' Answers the next showing of dialog as a user typing the file's whole path and pressing Open.
-	''' The dialog opens on the folder of its FileName, here one without images: Mono's file dialog
-	''' can deadlock on Open while it still makes thumbnails of the images it lists.
-	''' </summary>
-	Private Shared Sub Answer(ByVal dialog As FileDialog, ByVal path As String)
-		dialog.FileName = System.IO.Path.Combine(System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "FingerprintTests.empty")).FullName, "print.png")
-		Dim open As Button = GetField(Of Button)(dialog, "openSaveButton")
-		Dim timer As New Timer() With {.Interval = 50}
-		AddHandler timer.Tick, Sub()
-								   If open.FindForm() Is Nothing OrElse Not open.FindForm().Visible Then Return
-								   timer.Dispose()
-								   GetField(Of ComboBox)(dialog, "fileNameComboBox").Text = path
-								   open.PerformClick()
-							   End Sub
-		timer.Start()
 	End Sub
 
 	Private Function Enrolled() As FingerRecord()
@@ -281,7 +263,7 @@ Public Class FingerprintTests
 		End Using
 		Using form As New TenPrintCardForm()
 			WhenShown(Of TenPrintCardForm)(Sub(f)
-											  Answer(Control(Of OpenFileDialog)(f, "openFileDialog"), SaveTemp(card))
+											  AnswerFileDialog(Control(Of OpenFileDialog)(f, "openFileDialog"), SaveTemp(card))
 											  Click(Control(Of Button)(f, "btnOpen"))
 											  Click(Control(Of Button)(f, "btnOk"))
 										  End Sub)

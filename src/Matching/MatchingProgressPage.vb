@@ -47,12 +47,7 @@ Partial Public Class MatchingProgressPage
                 Dim s As Settings = Settings.Default
                 Dim task As ClusterClient.MatchingTask
                 Using matcher As New NMatcher()
-                    Tools.LoadMatcherSettings(matcher)
-                    Fingers.Tools.LoadMatcherSettings(matcher)
-                    Faces.Tools.LoadMatcherSettings(matcher)
-                    Irises.Tools.LoadMatcherSettings(matcher)
-                    Palms.Tools.LoadMatcherSettings(matcher)
-                    Voices.Tools.LoadMatcherSettings(matcher)
+                    Program.LoadMatcherSettings(matcher)
                     task = ClusterClient.Instance.StartMatchingTask(WizardData.Template.Save().ToByteArray(), s.Query, s.TaskMode, New Neurotec.Cluster.MatchingParameters(matcher), If(s.UseResultsLimit, s.ResultsLimit, 0))
                 End Using
                 AddHandler ClusterClient.Instance.IdentificationProgressChanged, AddressOf IdentificationProgressChanged
