@@ -133,7 +133,7 @@ Public Partial Class SelectModalityPage
 		' Native templates are read as raw bytes, and the file extension is not checked beyond
 		' this filter.
 		openTemplateDialog.Filter = "Template (*.dat;*.data)|*.dat;*.data| All files (*.*) | *.*"
-		EnableControls()
+		EnableStandardsControls(fingerExtractor, faceExtractor, irisExtractor)
 
 	End Sub
 
@@ -249,8 +249,6 @@ Public Partial Class SelectModalityPage
 			chbVoice.Enabled = False
 			chbVoice.Text = "Voice (No license present)"
 		End If
-
-		EnableStandardsControls(fingerExtractor, faceExtractor, irisExtractor)
 	End Sub
 
 	''' <summary>
@@ -538,7 +536,8 @@ Public Partial Class SelectModalityPage
 
 	''' <summary>
 	''' CheckedChanged fires for both the button losing its check and the one gaining it. Only the
-	''' newly checked one is acted on, so the update runs once per switch.
+	''' newly checked one is acted on, so the update runs once per switch. Back on "Prepare new
+	''' template", EnableControls enables only the licensed boxes.
 	''' </summary>
 	Private Sub RadioButtonCheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rBtnLoad.CheckedChanged, rBtnEnrollNew.CheckedChanged, rbStandards.CheckedChanged
 		Dim senderRadioButton As RadioButton = CType(sender, RadioButton)
@@ -548,6 +547,7 @@ Public Partial Class SelectModalityPage
 			chbFingerprints.Enabled = rBtnEnrollNew.Checked
 			chbFaces.Enabled = rBtnEnrollNew.Checked
 			chbVoice.Enabled = rBtnEnrollNew.Checked
+			If rBtnEnrollNew.Checked Then EnableControls()
 			' The template type group is enabled only while standards loading is selected.
 			gbTemplateType.Enabled = rbStandards.Checked
 		End If

@@ -69,9 +69,11 @@ Public Class WizardForm
 		Dim pg As WizardPage
 
 		' btnCancel is not declared WithEvents. Elsewhere its DialogResult of Cancel closes
-		' the form and Wizard_FormClosing does the work. Only under Mono is the click handled
-		' here.
+		' the form and Wizard_FormClosing does the work. Under Mono that DialogResult would
+		' close the form before the click handler runs, so there the button has none and the
+		' click is handled here.
 		If SampleSettingsProvider.IsMonoRuntime Then
+			btnCancel.DialogResult = DialogResult.None
 			AddHandler btnCancel.Click, AddressOf btnCancel_Click
 		End If
 
@@ -321,12 +323,11 @@ Public Class WizardForm
 	Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim args As New FormClosingEventArgs(CloseReason.UserClosing, False)
 		' Keeps the dialog open while the closing checks run. Cancel is set only once they
-		' pass, which closes it.
+		' pass and the wizard has closed.
 		DialogResult = DialogResult.None ' to prevent form closure
-		' Runs the same confirmation and ClickCancel handlers as a normal close.
+		' Runs the same confirmation, ClickCancel handlers and cancel action as a normal close.
 		Wizard_FormClosing(Me, args)
 		If args.Cancel Then Return
-		OnWizardAction(WizardAction.Cancel)
 		DialogResult = DialogResult.Cancel
 	End Sub
 
@@ -422,7 +423,8 @@ Public Class WizardForm
 				Return
 			End If
 		End If
-		OnWizardAction(WizardAction.Cancel)
+		' Moving to the cancel page keeps the wizard open.
+		e.Cancel = Not CancelPage()
 	End Sub
 
 	Private Sub pbLogo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbLogo.DoubleClick

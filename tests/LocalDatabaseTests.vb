@@ -40,7 +40,7 @@ Public Class LocalDatabaseTests
 	''' A finger record extracted by the stand-in extractor from a noise image; each seed gives
 	''' another finger.
 	''' </summary>
-	Private Shared Function NewFinger(ByVal seed As Integer) As FingerRecord
+	Friend Shared Function NewFinger(ByVal seed As Integer) As FingerRecord
 		Using bmp As Bitmap = NoiseImage(seed, 64, 64)
 			Dim image As NImage = NImage.FromBitmap(bmp)
 			Dim status As NfeExtractionStatus

@@ -37,6 +37,19 @@ Public Class WizardTests
 	End Sub
 
 	<Fact()> _
+	Public Sub SwitchingTheTemplateSourceKeepsUnlicensedModalitiesDisabled()
+		Using wizard As WizardForm = MainForm.CreateWizard(WizardScenario.Enroll)
+			wizard.ShowPage(0, False)
+			Dim page As SelectModalityPage = CType(wizard.GetCurrentPage(), SelectModalityPage)
+			GetField(Of RadioButton)(page, "rBtnLoad").Checked = True
+			GetField(Of RadioButton)(page, "rBtnEnrollNew").Checked = True
+			For Each box As String In New String() {"chbFingerprints", "chbFaces", "chbIrises", "chbPalms", "chbVoice"}
+				Assert.False(GetField(Of CheckBox)(page, box).Enabled)
+			Next
+		End Using
+	End Sub
+
+	<Fact()> _
 	Public Sub NextWithoutAModalityIsRefused()
 		Using wizard As WizardForm = MainForm.CreateWizard(WizardScenario.Enroll)
 			wizard.ShowPage(0, False)
@@ -60,6 +73,41 @@ Public Class WizardTests
 			wizard.Close()
 			Assert.False(wizard.Visible)
 		End Using
+	End Sub
+
+	<Fact()> _
+	Public Sub CancelAsksOnceAndAddThenCancelReturnsToTheSummary()
+		Dim earlier As Fingers.FingerRecord = LocalDatabaseTests.NewFinger(1)
+		Dim pages As New List(Of Integer)()
+		Dim fingers As New List(Of Integer)()
+		Using wizard As WizardForm = MainForm.CreateWizard(WizardScenario.Enroll)
+			Dim cancel As Button = GetField(Of Button)(wizard, "btnCancel")
+			Dim timer As New Timer() With {.Interval = 100}
+			AddHandler timer.Tick, Sub()
+									   timer.Stop()
+									   Click(cancel)
+									   pages.Add(wizard.CurrentPageNumber)
+									   WizardData.NewFingers.Add(earlier)
+									   wizard.ShowPage(1, False)
+									   Click(GetField(Of Button)(wizard.GetCurrentPage(), "btnAdd"))
+									   WizardData.NewFingers.Add(LocalDatabaseTests.NewFinger(2))
+									   Utilities.MessageHandler = Function(text, caption, buttons)
+																	  _messages.Add(text)
+																	  Return DialogResult.Yes
+																  End Function
+									   Click(cancel)
+									   pages.Add(wizard.CurrentPageNumber)
+									   fingers.Add(WizardData.Fingers.Count)
+									   fingers.Add(WizardData.NewFingers.Count)
+									   If wizard.Visible Then Click(cancel)
+								   End Sub
+			timer.Start()
+			wizard.Start()
+			timer.Dispose()
+		End Using
+		Assert.Equal(New String() {"Exit wizard?", "Exit wizard?", "Exit wizard?"}, _messages.ToArray())
+		Assert.Equal(New Integer() {0, 1}, pages.ToArray())
+		Assert.Equal(New Integer() {1, 0}, fingers.ToArray())
 	End Sub
 
 	<Fact()> _
