@@ -119,6 +119,21 @@ Public Class FingerprintTests
 	End Sub
 
 	<Fact()> _
+	Public Sub RemovingOneFingerOfASlapDropsOnlyThatFinger()
+		Open(Nothing)
+		ChooseScenario("Slaps")
+		LoadImage(NoiseImage(200, 160, 160))
+		Dim list As FingerRecordList = Ctl(Of FingerRecordList)("enrolledFingers")
+		Dim slap As TreeNode = Control(Of TreeView)(list, "treeView").Nodes(0)
+		Control(Of TreeView)(list, "treeView").SelectedNode = slap.Nodes(0)
+		Click(Control(Of Button)(list, "btnRemove"))
+		Dim expected As NFPosition() = {NFPosition.LeftRingFinger, NFPosition.LeftMiddleFinger, NFPosition.LeftIndexFinger}
+		Assert.Equal(expected, slap.Nodes.Cast(Of TreeNode)().Select(Function(n) CType(n.Tag, FingerRecord).Template.Position).ToArray())
+		ClickNext(_wizard)
+		Assert.Equal(expected, WizardData.Fingers.Select(Function(r) r.Template.Position).ToArray())
+	End Sub
+
+	<Fact()> _
 	Public Sub ScannerCapturesAFingerWithAPreview()
 		Open(SaveTemp(NoiseImage(300)))
 		ChooseScenario("PlainFinger")
@@ -133,6 +148,21 @@ Public Class FingerprintTests
 		Dim record As FingerRecord = Assert.Single(Enrolled())
 		Assert.Equal(NFPosition.Unknown, record.Template.Position)
 		Assert.Equal(NFImpressionType.LiveScanPlain, record.Template.ImpressionType)
+	End Sub
+
+	''' <summary>
+	''' A scanned rolled print keeps the impression it was captured with, for an unknown finger and
+	''' for a finger of the list.
+	''' </summary>
+	<Theory()> _
+	<InlineData("RolledFinger")> _
+	<InlineData("AllRolledFingers")> _
+	Public Sub ScannedRolledPrintIsRecordedAsRolled(ByVal scenario As String)
+		Open(SaveTemp(NoiseImage(302)))
+		ChooseScenario(scenario)
+		Click(Ctl(Of Button)("btnCapture"))
+		Assert.True(WaitFor(Function() Enrolled().Length > 0))
+		Assert.Equal(NFImpressionType.LiveScanRolled, Enrolled()(0).Template.ImpressionType)
 	End Sub
 
 	''' <summary>

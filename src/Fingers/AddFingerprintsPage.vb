@@ -1292,7 +1292,8 @@ Partial Public Class AddFingerprintsPage
 			' Extraction gets a clone, and the uncloned image is kept as the record's original.
 			Dim context = New ExtractTaskContext With {
 				.Image = CType(image.Clone(), Neurotec.Images.NGrayscaleImage),
-				.Position = NFPosition.Unknown
+				.Position = NFPosition.Unknown,
+				.Impression = impression
 			}
 			Try
 				Dim extraction As RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context, Me)
@@ -1355,7 +1356,8 @@ Partial Public Class AddFingerprintsPage
 				Dim context = New ExtractTaskContext With {
 					.Image = image,
 					.Position = currentFinger.Position,
-					.MissingPositions = currentFinger.MissingPositions
+					.MissingPositions = currentFinger.MissingPositions,
+					.Impression = impression
 				}
 				Try
 					Dim extraction As RunWorkerCompletedEventArgs = LongTaskForm.RunLongTask("Extracting", AddressOf ExtractDoWork, context, Me)

@@ -53,7 +53,7 @@ Namespace Fingers
 					Return
 				End If
 			End If
-			treeView.Nodes.Remove(selected)
+			selected.Remove()
 			If treeView.Nodes.Count = 0 Then
 				' Removing the last node leaves nothing selected, so this call disables the button
 				' and raises SelectedRecordChanged.
