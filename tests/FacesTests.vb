@@ -136,6 +136,30 @@ Public Class FacesTests
 	End Sub
 
 	''' <summary>
+	''' Play after the end of a video, or after Stop, plays it again from the start.
+	''' </summary>
+	<Fact()> _
+	Public Sub PlayAfterTheEndOrStopReplaysTheVideoFromTheStart()
+		Open(WizardScenario.Enroll, Nothing)
+		Click(Ctl(Of RadioButton)("rbVideo"))
+		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(1, 10).Select(Function(i) NoiseImage(100 + i, 64, 64)).ToList(), 10))
+		Click(Ctl(Of Button)("btnOpenFile"))
+		Dim position As TrackBar = Ctl(Of TrackBar)("trbPosition")
+		Dim stopped As Func(Of Boolean) = Function() Not Ctl(Of Button)("btnCapture").Enabled
+		Assert.True(WaitFor(stopped))
+		Click(Ctl(Of Button)("btnPlay"))
+		Assert.True(WaitFor(Function() position.Value > 0))
+		Assert.InRange(position.Value, 1, 400)
+
+		Assert.True(WaitFor(Function() position.Value >= 500))
+		Click(Ctl(Of Button)("btnStop"))
+		Assert.True(WaitFor(stopped))
+		Click(Ctl(Of Button)("btnPlay"))
+		Assert.True(WaitFor(Function() position.Value > 0))
+		Assert.InRange(position.Value, 1, 400)
+	End Sub
+
+	''' <summary>
 	''' Writes an animated GIF in 256 greys, each frame shown for delay hundredths of a second.
 	''' System.Drawing here cannot write one, so the pixel codes go out uncompressed: a clear code
 	''' every 250 pixels keeps them 9 bits wide.

@@ -154,6 +154,59 @@ Public Class SettingsTests
 		Assert.Equal(55, Faces.Tools.Extractor.MinIod)
 		Assert.Equal(60, LocalMatcher.Instance.Matcher.FacesMatchingThresholdNew)
 	End Sub
+
+	''' <summary>
+	''' The probe is the gallery image with its pixels above grey 64 moved weight of the way to
+	''' other noise (the dark pupil stays), a pair that scores about 40: above the general
+	''' threshold of 12, below the modality's threshold of 72. A finger probe also holds a finger
+	''' that matches exactly, and two matched fingers are needed.
+	''' </summary>
+	<Theory>
+	<InlineData("Faces", 0.294, "MatcherThreshold")>
+	<InlineData("Irises", 0.296, "MatcherThreshold")>
+	<InlineData("Fingers", 0.204, "MatcherMinimalMatchedFingerThreshold")>
+	Public Sub StoredModalityThresholdsDecideALocalIdentification(ByVal modality As String, ByVal weight As Double, ByVal setting As String)
+		Dim gallery As Bitmap = NoiseImage(1, 64, 64), probe As Bitmap = NoiseImage(1, 64, 64), other As Bitmap = NoiseImage(2, 64, 64)
+		For y As Integer = 0 To 63
+			For x As Integer = 0 To 63
+				Dim v As Integer = probe.GetPixel(x, y).R
+				If v > 64 Then v = CInt(Math.Round((1 - weight) * v + weight * other.GetPixel(x, y).R))
+				probe.SetPixel(x, y, Color.FromArgb(v, v, v))
+			Next
+		Next
+		Dim database As Database = Database.Load(Path.Combine(_folder, "db.xml"))
+		database.Add(New Record("pair", TemplateOf(modality, gallery, other).Save().ToByteArray()))
+		Matching.Settings.Default.MatchingThreshold = 12
+		Fingers.Settings.Default.MatcherMinimalMatchedFingerCount = 2
+		Dim settings As Configuration.ApplicationSettingsBase = CType(Reflection.Assembly.GetAssembly(GetType(Program)).GetType("Neurotec.Samples." & modality & ".Settings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+		For Each threshold As Integer In {72, 12}
+			settings(setting) = threshold
+			Program.LoadMatcherSettings(LocalMatcher.Instance.Matcher)
+			Dim found As MatchingResult() = LocalMatcher.Instance.Identify(TemplateOf(modality, probe, other), database, Sub(percent, count) Return)
+			Assert.Equal(threshold = 12, found.Length = 1)
+		Next
+	End Sub
+
+	''' <summary>
+	''' A face or iris template of the first image, or a finger template of both.
+	''' </summary>
+	Private Shared Function TemplateOf(ByVal modality As String, ByVal first As Bitmap, ByVal second As Bitmap) As NTemplate
+		Dim template As New NTemplate()
+		Dim image As Neurotec.Images.NGrayscaleImage = Neurotec.Images.NImage.FromBitmap(first).ToGrayscale()
+		Select Case modality
+			Case "Faces"
+				Dim details As NleDetectionDetails = Nothing, status As NleExtractionStatus
+				template.AddFaces().Records.Add(Faces.Tools.Extractor.Extract(image, details, status).Records(0))
+			Case "Irises"
+				Dim details As NeeSegmentationDetails = Nothing, status As NeeExtractionStatus
+				template.AddIrises().Records.Add(Irises.Tools.Extractor.Extract(image, NEPosition.Unknown, details, status))
+			Case Else
+				Dim status As NfeExtractionStatus
+				template.AddFingers().Records.Add(Fingers.Tools.Extractor.Extract(image, NFPosition.RightIndexFinger, NFImpressionType.LiveScanPlain, status))
+				template.AddFingers().Records.Add(Fingers.Tools.Extractor.Extract(Neurotec.Images.NImage.FromBitmap(second).ToGrayscale(), NFPosition.RightMiddleFinger, NFImpressionType.LiveScanPlain, status))
+		End Select
+		Return template
+	End Function
 #End Region
 
 #Region "Extraction panels"

@@ -6,8 +6,11 @@ Namespace Neurotec.Biometrics
 	''' <summary>
 	''' Scores every probe record against the gallery records of its modality: cosine similarity s
 	''' gives 0 below 0.95 and (s - 0.95) * 20000 above, so the same sample scores 1000; record scores
-	''' below MatchingThreshold count as 0. A modality scores the sum of its probe records' best
-	''' scores, the overall score fuses the modalities as FusionType says.
+	''' below the modality's threshold (FacesMatchingThresholdNew, IrisesMatchingThreshold, else
+	''' MatchingThreshold) count as 0. A modality scores the sum of its probe records' best scores,
+	''' the overall score fuses the modalities as FusionType says and counts as 0 below
+	''' MatchingThreshold. The speeds, maximal rotations and FingersMode have no meaning for the
+	''' stand-in's features and are only stored.
 	''' </summary>
 	Public Class NMatcher
 		Implements IDisposable
@@ -21,7 +24,7 @@ Namespace Neurotec.Biometrics
 		Public Property FingersMatchingSpeed As NMatchingSpeed = NMatchingSpeed.Low
 		Public Property FingersMode As UInteger
 		Public Property FingersMaximalRotation As Byte = 128
-		''' <summary>Matched finger records needed (at most as many as the probe has) for a finger score.</summary>
+		''' <summary>Matched finger records (scoring FingersMinMatchedCountThreshold or more) needed, at most as many as the probe has, for a finger score.</summary>
 		Public Property FingersMinMatchedCount As Integer = 1
 		Public Property FingersMinMatchedCountThreshold As Integer = 24
 		Public Property IrisesMatchingSpeed As NMatchingSpeed = NMatchingSpeed.Low
@@ -51,19 +54,19 @@ Namespace Neurotec.Biometrics
 		Private Function Match(ByVal probe As NTemplate, ByVal gallery As NTemplate) As NMatchingDetails
 			Dim d As New NMatchingDetails()
 			Dim score As Integer
-			d.Fingers = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Fingers, gallery.Fingers, FingersMinMatchedCount, score)
+			d.Fingers = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Fingers, gallery.Fingers, FingersMinMatchedCount, FingersMinMatchedCountThreshold, score)
 			d.FingersScore = score
 			If Both(probe.Fingers, gallery.Fingers) Then d.BiometricType = d.BiometricType Or NBiometricType.Finger
-			d.Palms = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Palms, gallery.Palms, PalmsMinMatchedCount, score)
+			d.Palms = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Palms, gallery.Palms, PalmsMinMatchedCount, PalmsMinMatchedCountThreshold, score)
 			d.PalmsScore = score
 			If Both(probe.Palms, gallery.Palms) Then d.BiometricType = d.BiometricType Or NBiometricType.Palm
-			d.Faces = MatchPart(Of NLMatchingDetails, NLRecord)(probe.Faces, gallery.Faces, 1, score)
+			d.Faces = MatchPart(Of NLMatchingDetails, NLRecord)(probe.Faces, gallery.Faces, 1, 0, score)
 			d.FacesScore = score
 			If Both(probe.Faces, gallery.Faces) Then d.BiometricType = d.BiometricType Or NBiometricType.Face
-			d.Irises = MatchPart(Of NEMatchingDetails, NERecord)(probe.Irises, gallery.Irises, IrisesMinMatchedCount, score)
+			d.Irises = MatchPart(Of NEMatchingDetails, NERecord)(probe.Irises, gallery.Irises, IrisesMinMatchedCount, IrisesMinMatchedCountThreshold, score)
 			d.IrisesScore = score
 			If Both(probe.Irises, gallery.Irises) Then d.BiometricType = d.BiometricType Or NBiometricType.Iris
-			d.Voices = MatchPart(Of NSMatchingDetails, NSRecord)(probe.Voices, gallery.Voices, 1, score)
+			d.Voices = MatchPart(Of NSMatchingDetails, NSRecord)(probe.Voices, gallery.Voices, 1, 0, score)
 			d.VoicesScore = score
 			If Both(probe.Voices, gallery.Voices) Then d.BiometricType = d.BiometricType Or NBiometricType.Voice
 
@@ -80,9 +83,10 @@ Namespace Neurotec.Biometrics
 
 		''' <summary>
 		''' One details entry per probe record: the gallery record with the best score, or -1. The
-		''' part's score is 0 unless Min(minMatched, probe records) of them matched.
+		''' part's score is 0 unless Min(minMatched, probe records) of them matched with a score of
+		''' minMatchedThreshold or more.
 		''' </summary>
-		Private Function MatchPart(Of TD As {NXMatchingDetails, New}, T As NRecord)(ByVal probe As NTemplatePart(Of T), ByVal gallery As NTemplatePart(Of T), ByVal minMatched As Integer, ByRef score As Integer) As TD()
+		Private Function MatchPart(Of TD As {NXMatchingDetails, New}, T As NRecord)(ByVal probe As NTemplatePart(Of T), ByVal gallery As NTemplatePart(Of T), ByVal minMatched As Integer, ByVal minMatchedThreshold As Integer, ByRef score As Integer) As TD()
 			score = 0
 			If probe Is Nothing Then Return New TD() {}
 			Dim result(probe.Records.Count - 1) As TD
@@ -98,7 +102,7 @@ Namespace Neurotec.Biometrics
 					End If
 				Next
 				If result(i).MatchedIndex <> -1 Then
-					matched += 1
+					If result(i).Score >= minMatchedThreshold Then matched += 1
 					score += result(i).Score
 				End If
 			Next
@@ -111,7 +115,10 @@ Namespace Neurotec.Biometrics
 			Dim similarity As Double = FeatureMath.Similarity(a.Features, b.Features)
 			If similarity < MinSimilarity Then Return 0
 			Dim score As Integer = CInt(Math.Round((similarity - MinSimilarity) * 20000))
-			Return If(score < MatchingThreshold, 0, score)
+			Dim threshold As Integer = MatchingThreshold
+			If TypeOf a Is NLRecord Then threshold = FacesMatchingThresholdNew
+			If TypeOf a Is NERecord Then threshold = IrisesMatchingThreshold
+			Return If(score < threshold, 0, score)
 		End Function
 
 		Public Sub Dispose() Implements IDisposable.Dispose

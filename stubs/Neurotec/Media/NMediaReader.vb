@@ -115,8 +115,14 @@ Namespace Neurotec.Media
 			Restart()
 		End Sub
 
+		''' <summary>
+		''' Stops reading and returns to the start.
+		''' </summary>
 		Public Sub [Stop]()
-			_started = False
+			SyncLock _frameLock
+				_started = False
+				_index = 0
+			End SyncLock
 		End Sub
 
 		''' <summary>
