@@ -154,7 +154,10 @@ Public Class RemoteTests
 		Dim s As Settings = Settings.Default
 		s.MatcherServerAddress = "127.0.0.1"
 		s.MatcherClientPort = FreePort()
-		s.MatcherAdminPort = FreePort()
+		' Two free ports asked for in a row are now and then the same one.
+		Do
+			s.MatcherAdminPort = FreePort()
+		Loop While s.MatcherAdminPort = s.MatcherClientPort
 		Dim arguments As IEnumerable(Of String) = New String() {ServerExe, s.MatcherClientPort.ToString(), s.MatcherAdminPort.ToString()}.Concat(databaseArguments)
 		_server = Process.Start(New ProcessStartInfo("mono", String.Join(" ", arguments.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True})
 		Assert.StartsWith("Listening", _server.StandardOutput.ReadLine())
