@@ -54,19 +54,19 @@ Namespace Neurotec.Biometrics
 		Private Function Match(ByVal probe As NTemplate, ByVal gallery As NTemplate) As NMatchingDetails
 			Dim d As New NMatchingDetails()
 			Dim score As Integer
-			d.Fingers = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Fingers, gallery.Fingers, FingersMinMatchedCount, FingersMinMatchedCountThreshold, score)
+			d.Fingers = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Fingers, gallery.Fingers, MatchingThreshold, FingersMinMatchedCount, FingersMinMatchedCountThreshold, score)
 			d.FingersScore = score
 			If Both(probe.Fingers, gallery.Fingers) Then d.BiometricType = d.BiometricType Or NBiometricType.Finger
-			d.Palms = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Palms, gallery.Palms, PalmsMinMatchedCount, PalmsMinMatchedCountThreshold, score)
+			d.Palms = MatchPart(Of NFMatchingDetails, NFRecord)(probe.Palms, gallery.Palms, MatchingThreshold, PalmsMinMatchedCount, PalmsMinMatchedCountThreshold, score)
 			d.PalmsScore = score
 			If Both(probe.Palms, gallery.Palms) Then d.BiometricType = d.BiometricType Or NBiometricType.Palm
-			d.Faces = MatchPart(Of NLMatchingDetails, NLRecord)(probe.Faces, gallery.Faces, 1, 0, score)
+			d.Faces = MatchPart(Of NLMatchingDetails, NLRecord)(probe.Faces, gallery.Faces, FacesMatchingThresholdNew, 1, 0, score)
 			d.FacesScore = score
 			If Both(probe.Faces, gallery.Faces) Then d.BiometricType = d.BiometricType Or NBiometricType.Face
-			d.Irises = MatchPart(Of NEMatchingDetails, NERecord)(probe.Irises, gallery.Irises, IrisesMinMatchedCount, IrisesMinMatchedCountThreshold, score)
+			d.Irises = MatchPart(Of NEMatchingDetails, NERecord)(probe.Irises, gallery.Irises, IrisesMatchingThreshold, IrisesMinMatchedCount, IrisesMinMatchedCountThreshold, score)
 			d.IrisesScore = score
 			If Both(probe.Irises, gallery.Irises) Then d.BiometricType = d.BiometricType Or NBiometricType.Iris
-			d.Voices = MatchPart(Of NSMatchingDetails, NSRecord)(probe.Voices, gallery.Voices, 1, 0, score)
+			d.Voices = MatchPart(Of NSMatchingDetails, NSRecord)(probe.Voices, gallery.Voices, MatchingThreshold, 1, 0, score)
 			d.VoicesScore = score
 			If Both(probe.Voices, gallery.Voices) Then d.BiometricType = d.BiometricType Or NBiometricType.Voice
 
@@ -82,11 +82,11 @@ Namespace Neurotec.Biometrics
 		End Function
 
 		''' <summary>
-		''' One details entry per probe record: the gallery record with the best score, or -1. The
-		''' part's score is 0 unless Min(minMatched, probe records) of them matched with a score of
-		''' minMatchedThreshold or more.
+		''' One details entry per probe record: the gallery record with the best score (record scores
+		''' below threshold count as 0), or -1. The part's score is 0 unless Min(minMatched, probe
+		''' records) of them matched with a score of minMatchedThreshold or more.
 		''' </summary>
-		Private Function MatchPart(Of TD As {NXMatchingDetails, New}, T As NRecord)(ByVal probe As NTemplatePart(Of T), ByVal gallery As NTemplatePart(Of T), ByVal minMatched As Integer, ByVal minMatchedThreshold As Integer, ByRef score As Integer) As TD()
+		Private Function MatchPart(Of TD As {NXMatchingDetails, New}, T As NRecord)(ByVal probe As NTemplatePart(Of T), ByVal gallery As NTemplatePart(Of T), ByVal threshold As Integer, ByVal minMatched As Integer, ByVal minMatchedThreshold As Integer, ByRef score As Integer) As TD()
 			score = 0
 			If probe Is Nothing Then Return New TD() {}
 			Dim result(probe.Records.Count - 1) As TD
@@ -95,7 +95,7 @@ Namespace Neurotec.Biometrics
 				result(i) = New TD() With {.MatchedIndex = -1}
 				If gallery Is Nothing Then Continue For
 				For j As Integer = 0 To gallery.Records.Count - 1
-					Dim s As Integer = RecordScore(probe.Records(i), gallery.Records(j))
+					Dim s As Integer = RecordScore(probe.Records(i), gallery.Records(j), threshold)
 					If s > result(i).Score Then
 						result(i).Score = s
 						result(i).MatchedIndex = j
@@ -110,14 +110,11 @@ Namespace Neurotec.Biometrics
 			Return result
 		End Function
 
-		Private Function RecordScore(ByVal a As NRecord, ByVal b As NRecord) As Integer
+		Private Function RecordScore(ByVal a As NRecord, ByVal b As NRecord, ByVal threshold As Integer) As Integer
 			If VoicesUniquePhrasesOnly AndAlso TypeOf a Is NSRecord AndAlso DirectCast(a, NSRecord).PhraseId <> DirectCast(b, NSRecord).PhraseId Then Return 0
 			Dim similarity As Double = FeatureMath.Similarity(a.Features, b.Features)
 			If similarity < MinSimilarity Then Return 0
 			Dim score As Integer = CInt(Math.Round((similarity - MinSimilarity) * 20000))
-			Dim threshold As Integer = MatchingThreshold
-			If TypeOf a Is NLRecord Then threshold = FacesMatchingThresholdNew
-			If TypeOf a Is NERecord Then threshold = IrisesMatchingThreshold
 			Return If(score < threshold, 0, score)
 		End Function
 
