@@ -124,8 +124,9 @@ Public Class FingerprintTests
 		ChooseScenario("Slaps")
 		LoadImage(NoiseImage(200, 160, 160))
 		Dim list As FingerRecordList = Ctl(Of FingerRecordList)("enrolledFingers")
-		Dim slap As TreeNode = Control(Of TreeView)(list, "treeView").Nodes(0)
-		Control(Of TreeView)(list, "treeView").SelectedNode = slap.Nodes(0)
+		Dim tree As TreeView = Control(Of TreeView)(list, "treeView")
+		Dim slap As TreeNode = tree.Nodes(0)
+		tree.SelectedNode = slap.Nodes(0)
 		Click(Control(Of Button)(list, "btnRemove"))
 		Dim expected As NFPosition() = {NFPosition.LeftRingFinger, NFPosition.LeftMiddleFinger, NFPosition.LeftIndexFinger}
 		Assert.Equal(expected, slap.Nodes.Cast(Of TreeNode)().Select(Function(n) CType(n.Tag, FingerRecord).Template.Position).ToArray())
