@@ -247,6 +247,7 @@ Public Class ClusterClient
             End If
 
             Dim resultTaskId As ClusterStatusCode = received.GetTaskID(taskId)
+            received.DestroyPacket()
 
             If resultTaskId = ClusterStatusCode.Success Then
                 ' A task ID of -1 with a Success status means the cluster refused the task.
@@ -267,6 +268,7 @@ Public Class ClusterClient
             ' Only the inner message is kept; the original exception object is not attached.
             Throw New Exception("Error while sending matching task." & vbLf & e.Message)
         Finally
+            newTask.DestroyPacket()
             If comm IsNot Nothing Then
                 comm.Close()
                 comm = Nothing
@@ -356,13 +358,14 @@ Public Class ClusterClient
             result = received.GetResultsErrorString(errMsg)
             If result = ClusterStatusCode.Success Then
                 If errMsg <> "" Then
+                    received.DestroyPacket()
                     Throw New Exception(errMsg)
                 End If
             End If
             ' Results are copied into the task before the received packet is destroyed.
             result = received.GetResults(matchingTask.results)
-            CheckClusterStatusCode(result)
             received.DestroyPacket()
+            CheckClusterStatusCode(result)
 
             CheckClusterStatusCode(result)
             resultDelete = ClientPacket.CreateResultDelete(matchingTask.taskId)
@@ -443,6 +446,14 @@ Public Class ClusterClient
 
             Return nodeIDList.ToArray()
         Finally
+            If packetReceived IsNot Nothing Then
+                packetReceived.DestroyPacket()
+                packetReceived = Nothing
+            End If
+            If packet IsNot Nothing Then
+                packet.DestroyPacket()
+                packet = Nothing
+            End If
         End Try
     End Function
 

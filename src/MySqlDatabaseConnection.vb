@@ -225,7 +225,7 @@ Public Class MySqlDatabaseConnection
 			command = conn.CreateCommand()
 
 			' Create the command
-			command.CommandText = String.Format("SHOW COLUMNS FROM {0}", Me.Table)
+			command.CommandText = String.Format("SHOW COLUMNS FROM {0}", table)
 			reader = command.ExecuteReader()
 
 			While reader.Read()

@@ -502,7 +502,7 @@ Public Partial Class SelectModalityPage
 
 		If Not template.Palms Is Nothing Then
 			For Each palm As NFRecord In template.Palms.Records
-				WizardData.Palms.Add(New Palms.PalmRecord(palm, Nothing, Nothing))
+				WizardData.NewPalms.Add(New Palms.PalmRecord(palm, Nothing, Nothing))
 			Next palm
 		End If
 
@@ -520,7 +520,7 @@ Public Partial Class SelectModalityPage
 
 		If Not template.Faces Is Nothing Then
 			' All face records in the template go into a single FaceRecord.
-			WizardData.Faces.Add(New Faces.FaceRecord(template.Faces, Nothing, Nothing))
+			WizardData.NewFaces.Add(New Faces.FaceRecord(template.Faces, Nothing, Nothing))
 		End If
 
 		Return True

@@ -163,9 +163,9 @@ Public Class WizardForm
 		page.Visible = False
 		_pages.Insert(index, page)
 
-		' Keeps _currentPage on the same page when a page is inserted before it. For example,
-		' with current 2 and an insert at 1, current becomes 3.
-		If index < _currentPage Then _currentPage = _currentPage + 1
+		' Keeps _currentPage on the same page when a page is inserted before or at it. For
+		' example, with current 2 and an insert at 1 or 2, current becomes 3.
+		If index <= _currentPage Then _currentPage = _currentPage + 1
 		' Does nothing before Start, because there is no current node to select yet.
 		UpdatePageList()
 	End Sub
@@ -390,9 +390,10 @@ Public Class WizardForm
 		End Using
 
 		Using foreBrush As System.Drawing.Brush = New SolidBrush(CType(IIf(selected, SystemColors.MenuBar, SystemColors.MenuText), Color))
-			Dim sf As StringFormat = New StringFormat
-			sf.Alignment = StringAlignment.Center
-			gfx.DrawString(selectedNode.Text, tvPages.Font, foreBrush, e.Bounds, sf)
+			Using sf As StringFormat = New StringFormat
+				sf.Alignment = StringAlignment.Center
+				gfx.DrawString(selectedNode.Text, tvPages.Font, foreBrush, e.Bounds, sf)
+			End Using
 		End Using
 	End Sub
 

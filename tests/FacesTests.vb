@@ -58,6 +58,7 @@ Public Class FacesTests
 
 		Assert.Empty(_messages)
 		Assert.Equal("Template created", Ctl(Of Label)("lblExtractionResult").Text)
+		Assert.True(Ctl(Of Label)("lblExtractionResult").Visible)
 		Dim view As NLView = Ctl(Of NLView)("nlView")
 		Assert.NotNull(view.Image)
 		Assert.True(view.DetectionDetails(0).FaceAvailable)
@@ -90,6 +91,7 @@ Public Class FacesTests
 		Dim status As Label = Ctl(Of Label)("lblStatus")
 		Assert.True(WaitFor(Function() status.Text = "Live view: 1 face(s) detected."))
 		Assert.True(Ctl(Of CheckBox)("chbLiveView").Checked)
+		Assert.False(Ctl(Of Label)("lblExtractionResult").Visible)
 		Assert.NotNull(Ctl(Of NLView)("nlView").Image)
 
 		Click(Ctl(Of Button)("btnCapture"))
@@ -157,6 +159,37 @@ Public Class FacesTests
 		Click(Ctl(Of Button)("btnPlay"))
 		Assert.True(WaitFor(Function() position.Value > 0))
 		Assert.InRange(position.Value, 1, 400)
+	End Sub
+
+	''' <summary>
+	''' Another video opened while one is paused plays at once. Should the page wait for the paused
+	''' one, a click on Pause after 10 s lets it go on, and the test fails.
+	''' </summary>
+	<Fact()> _
+	Public Sub VideoOpenedWhileAnotherIsPausedPlays()
+		Open(WizardScenario.Enroll, Nothing)
+		Click(Ctl(Of RadioButton)("rbVideo"))
+		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(1, 20).Select(Function(i) NoiseImage(100 + i, 64, 64)).ToList(), 10))
+		Click(Ctl(Of Button)("btnOpenFile"))
+		Dim position As TrackBar = Ctl(Of TrackBar)("trbPosition")
+		Assert.True(WaitFor(Function() position.Value > 0))
+		Click(Ctl(Of Button)("btnPause"))
+
+		Dim waited As Boolean = False
+		Dim watchdog As New Timer() With {.Interval = 10000}
+		AddHandler watchdog.Tick, Sub()
+									  watchdog.Dispose()
+									  waited = True
+									  Click(Ctl(Of Button)("btnPause"))
+								  End Sub
+		watchdog.Start()
+		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(1, 10).Select(Function(i) NoiseImage(200 + i, 64, 64)).ToList(), 10))
+		Click(Ctl(Of Button)("btnOpenFile"))
+		watchdog.Dispose()
+		Assert.False(waited)
+		Assert.Equal(1000, position.Maximum)
+		Assert.True(WaitFor(Function() position.Value > 0))
+		Assert.Empty(_messages)
 	End Sub
 
 	''' <summary>

@@ -135,6 +135,23 @@ Public Class FingerprintTests
 	End Sub
 
 	<Fact()> _
+	Public Sub RemovingTheOnlyFingerOfASlapEmptiesTheList()
+		Open(Nothing)
+		ChooseScenario("Slaps")
+		Dim slap As MultiFinger = CType(Ctl(Of FingerSelector)("fSelector").Slaps(NFPosition.PlainLeftFourFingers), MultiFinger)
+		For Each position As NFPosition In {NFPosition.LeftLittleFinger, NFPosition.LeftRingFinger, NFPosition.LeftMiddleFinger}
+			slap(position).Amputated = True
+		Next
+		LoadImage(NoiseImage(201, 160, 160))
+		Dim list As FingerRecordList = Ctl(Of FingerRecordList)("enrolledFingers")
+		Dim tree As TreeView = Control(Of TreeView)(list, "treeView")
+		tree.SelectedNode = Assert.Single(tree.Nodes(0).Nodes.Cast(Of TreeNode)())
+		Click(Control(Of Button)(list, "btnRemove"))
+		Assert.Equal(0, list.RecordCount)
+		Assert.False(Control(Of Button)(list, "btnRemove").Enabled)
+	End Sub
+
+	<Fact()> _
 	Public Sub ScannerCapturesAFingerWithAPreview()
 		Open(SaveTemp(NoiseImage(300)))
 		ChooseScenario("PlainFinger")

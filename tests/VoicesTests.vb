@@ -62,6 +62,21 @@ Public Class VoicesTests
 		AssertVoiceOnSummary(phrase)
 	End Sub
 
+	''' <summary>
+	''' A file longer than the longest phrase gives the phrase, and reading stops at its end.
+	''' </summary>
+	<Fact()> _
+	Public Sub WavFileLongerThanAPhraseEndsTheCapture()
+		Open(Nothing)
+		Dim phrase As AddVoicesPage.Phrase = SelectedPhrase()
+		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteWav(CInt(Voices.Tools.Extractor.MaxPhraseDurationRaw / 1000) + 3, 1))
+		Click(Ctl(Of Button)("btnOpenFile"))
+		Assert.True(WaitFor(Function() Ctl(Of Label)("lblStatus").Text = "Template created!"))
+		Assert.True(WaitFor(Function() Not GetField(Of ComponentModel.BackgroundWorker)(_page, "backgroundWorker").IsBusy))
+		Assert.Empty(_messages)
+		AssertVoiceOnSummary(phrase)
+	End Sub
+
 	<Fact()> _
 	Public Sub MicrophoneShowsTheLevelAndRecordsAPhrase()
 		Open(WriteWav(3, 2))

@@ -50,6 +50,17 @@ Public Class WizardTests
 	End Sub
 
 	<Fact()> _
+	Public Sub PageInsertedAtTheShownOneKeepsItShown()
+		Using wizard As WizardForm = MainForm.CreateWizard(WizardScenario.Identify)
+			wizard.ShowPage(0, False)
+			Dim shown As WizardPage = wizard.GetCurrentPage()
+			wizard.InsertPage(0, New Matching.MatchingProgressPage())
+			Assert.Same(shown, wizard.GetCurrentPage())
+			Assert.Equal(1, wizard.CurrentPageNumber)
+		End Using
+	End Sub
+
+	<Fact()> _
 	Public Sub NextWithoutAModalityIsRefused()
 		Using wizard As WizardForm = MainForm.CreateWizard(WizardScenario.Enroll)
 			wizard.ShowPage(0, False)

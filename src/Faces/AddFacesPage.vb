@@ -222,9 +222,9 @@ Public Partial Class AddFacesPage
                                 Dim bestFrame As Integer
                                 template = _extractor.ExtractEnd(bestFrame, extractionStatus)
                                 If extractionStatus = NleExtractionStatus.Ok Then
-                                    Dim imageToSend As NImage = image
-                                    ' If bestFrame falls outside the captured list, the current
-                                    ' frame is used instead.
+                                    Dim imageToSend As NImage = capturedImages(capturedImages.Count - 1)
+                                    ' If bestFrame falls outside the captured list, the clone of
+                                    ' the current frame is used instead.
                                     If bestFrame < capturedImages.Count AndAlso bestFrame >= 0 Then
                                         imageToSend = capturedImages(bestFrame)
                                     End If
@@ -461,10 +461,15 @@ Public Partial Class AddFacesPage
 
     ''' <summary>
     ''' Removes the handlers added in PageOpened; the pairs must stay matched or a reopened page
-    ''' receives events twice. CancelCapture only requests the stop.
+    ''' receives events twice. CancelCapture only requests the stop, so the worker, which reads
+    ''' the video reader, is waited for before the reader is disposed.
     ''' </summary>
     Private Sub AddFacesPage_PageClosed(ByVal page As WizardPage) Handles Me.PageClosed
         CancelCapture()
+        While [IsCapturing]
+            Thread.Sleep(50)
+            Application.DoEvents()
+        End While
         RemoveHandler _deviceManager.DeviceAdded, AddressOf devMan_DeviceAdded
         RemoveHandler _deviceManager.DeviceRemoved, AddressOf devMan_DeviceRemoved
 
@@ -543,10 +548,12 @@ Public Partial Class AddFacesPage
         openFileDialog.Filter = String.Empty
         If openFileDialog.ShowDialog = DialogResult.OK Then
             Try
-                If _videoReader IsNot Nothing Then
-                    _videoReader.Dispose()
-                End If
-                _videoReader = New NMediaReader(openFileDialog.FileName, NMediaType.Video, False)
+                SyncLock _readerLock
+                    If _videoReader IsNot Nothing Then
+                        _videoReader.Dispose()
+                    End If
+                    _videoReader = New NMediaReader(openFileDialog.FileName, NMediaType.Video, False)
+                End SyncLock
                 StartReader()
                 Return True
             Catch ex As Exception
@@ -583,6 +590,7 @@ Public Partial Class AddFacesPage
                         _newRecord = New FaceRecord(template, image, New NleDetectionDetails() {details})
                     End If
                     SetImageToView(image.ToBitmap(), New NleDetectionDetails() {details}, status, 100, TimeSpan.Zero)
+                    If _newRecord Is Nothing Then image.Dispose()
                 End Using
             Catch ex As Exception
                 Utilities.ShowError(ex)
@@ -650,7 +658,7 @@ Public Partial Class AddFacesPage
                     lblExtractionResult.Text = status.ToString()
             End Select
             ' The message is hidden again by tmrShowMessage after 2000 ms.
-            If status <> NleExtractionStatus.Ok AndAlso status <> NleExtractionStatus.TemplateCreationFailed Then
+            If status <> NleExtractionStatus.None AndAlso status <> NleExtractionStatus.TemplateCreationFailed Then
                 lblExtractionResult.Visible = True
                 tmrShowMessage.Enabled = True
             End If
@@ -764,11 +772,11 @@ Public Partial Class AddFacesPage
         trbPosition.Value = 0
         ' RunWorkerAsync throws while the worker is busy, so the previous run must finish first.
         ' Its RunWorkerCompleted disables Capture for video, which is why Capture is enabled only
-        ' after this wait.
+        ' after this wait. A paused worker only exits once the pause is lifted.
+        _pause = False
         While backgroundWorker.IsBusy
             Application.DoEvents()
         End While
-        _pause = False
         _videoReader.Start()
         btnCapture.Enabled = True
         backgroundWorker.RunWorkerAsync()

@@ -40,8 +40,11 @@ Namespace Fingers
 				multiRecord.Segments.RemoveAt(selected.Index)
 				multiRecord.SegmentedFingers.RemoveAt(selected.Index)
 				If multiRecord.SegmentedFingers.Count = 0 Then
+					' Removing the selected row itself moves the selection on, as below.
+					treeView.SelectedNode = selected.Parent
 					treeView.Nodes.Remove(selected.Parent)
 					treeView.Invalidate()
+					If treeView.Nodes.Count = 0 Then treeView_AfterSelect(Me, New TreeViewEventArgs(selected, TreeViewAction.Unknown))
 					Return
 				End If
 				' With one finger left, the parent node turns into that single finger's record and

@@ -435,6 +435,7 @@ Partial Public Class FingerSelector
 									pnt = ToAbsolute(lastPoint, pnt)
 								End If
 								gp.AddLine(lastPoint, pnt)
+								lastPoint = pnt
 							ElseIf values(index) = "z" OrElse values(index) = "Z" Then
 								gp.CloseFigure()
 								index += 1
@@ -918,7 +919,9 @@ Partial Public Class FingerSelector
 				Using pen As New Pen(Color.FromArgb(CInt(Fix(_strokeAlpha * 255)), Color.Black))
 					g.DrawPath(pen, Me._gp)
 					If Fill Then
-						g.FillPath(New SolidBrush(Me.FillColor), Me._gp)
+						Using brush As New SolidBrush(Me.FillColor)
+							g.FillPath(brush, Me._gp)
+						End Using
 					End If
 				End Using
 			End Sub
@@ -1674,7 +1677,7 @@ Partial Public Class FingerSelector
 			End If
 			' A single finger inside a slap that is still highlighted stays highlighted, so
 			' leaving the finger does not break the slap's colouring.
-			If finger.Owner Is Me._fingers Then
+			If finger IsNot Nothing AndAlso finger.Owner Is Me._fingers Then
 				Dim slap_item As Finger = GetSlapItem(finger.Position)
 				If slap_item.Highlight Then
 					finger.Highlight = True

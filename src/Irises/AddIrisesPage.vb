@@ -55,6 +55,11 @@ Partial Public Class AddIrisesPage
     ''' At most one view is highlighted at a time; Nothing clears both.
     ''' </summary>
     Private Sub SetIrisAsActive(ByVal iris As IrisView)
+        ' The capture worker calls this too; the views are changed on the UI thread.
+        If InvokeRequired Then
+            Invoke(New Action(Of IrisView)(AddressOf SetIrisAsActive), iris)
+            Return
+        End If
         If (iris IsNot Nothing) Then
             current = iris
             current.Highlight = True
@@ -349,14 +354,19 @@ Partial Public Class AddIrisesPage
                         End If
                         Dim task As New ExtractTaskContext
                         task.IrisView = GetViewByPosition(unscanned, attribute.Position)
-                        task.Image = CType(grayImage, NImage).Crop(CUInt(attribute.BoundingRect.Left), CUInt(attribute.BoundingRect.Top), CUInt(attribute.BoundingRect.Width), CUInt(attribute.BoundingRect.Height)).ToGrayscale()
+                        Using cropped As NImage = CType(grayImage, NImage).Crop(CUInt(attribute.BoundingRect.Left), CUInt(attribute.BoundingRect.Top), CUInt(attribute.BoundingRect.Width), CUInt(attribute.BoundingRect.Height))
+                            task.Image = cropped.ToGrayscale()
+                        End Using
                         task.Position = attribute.Position
                         irisTasks.Add(task)
                     Next
+                    grayImage.Dispose()
                 End If
             Catch ex As System.Exception
-                current.Image = Nothing
-                current.Record = Nothing
+                Invoke(New MethodInvoker(Sub()
+                                             current.Image = Nothing
+                                             current.Record = Nothing
+                                         End Sub))
                 SetIrisAsActive(Nothing)
                 Utilities.ShowError(ex)
                 Return
@@ -392,10 +402,14 @@ Partial Public Class AddIrisesPage
 
                             unscanned.Remove(current)
                             image.Dispose()
+                        ElseIf image IsNot Nothing Then
+                            image.Dispose()
                         End If
                     Catch ex As System.Exception
-                        current.Image = Nothing
-                        current.Record = Nothing
+                        Invoke(New MethodInvoker(Sub()
+                                                     current.Image = Nothing
+                                                     current.Record = Nothing
+                                                 End Sub))
                         SetIrisAsActive(Nothing)
                         Utilities.ShowError(ex)
                         Return
@@ -415,7 +429,7 @@ Partial Public Class AddIrisesPage
                 If res.Error IsNot Nothing Then
                     Throw res.Error
                 End If
-                irisTask.IrisView.Record = New IrisRecord(irisTask.Record, irisTask.SegmentationDetails, irisTask.Image)
+                Invoke(New MethodInvoker(Sub() irisTask.IrisView.Record = New IrisRecord(irisTask.Record, irisTask.SegmentationDetails, irisTask.Image)))
                 SetIrisAsActive(Nothing)
             Catch ex As System.Exception
                 Utilities.ShowError(ex)

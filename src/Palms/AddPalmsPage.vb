@@ -129,7 +129,9 @@ Partial Public Class AddPalmsPage
 
             ' Set position list for left and right hand
             SetPositionList(palmPositions)
-            cbLeftHand.SelectedItem = cbLeftHand.Items(0)
+            If cbLeftHand.Items.Count > 0 Then
+                cbLeftHand.SelectedItem = cbLeftHand.Items(0)
+            End If
         Else
             SetPositionList(Nothing)
             palmSelector.SetAllowedPalmPositions(Nothing)
@@ -316,6 +318,11 @@ Partial Public Class AddPalmsPage
     End Sub
 
     Private Sub scanner_Preview(ByVal sender As Object, ByVal e As NFScannerPreviewEventArgs)
+        ' Frames are raised on the capturing worker's thread and are drawn on the UI thread.
+        If pbImage.InvokeRequired Then
+            pbImage.Invoke(New EventHandler(Of NFScannerPreviewEventArgs)(AddressOf scanner_Preview), sender, e)
+            Return
+        End If
         ' The previous preview bitmap is disposed before each new frame replaces it, so frames do
         ' not pile up undisposed.
         If pbImage.Image IsNot Nothing Then
@@ -401,6 +408,7 @@ Partial Public Class AddPalmsPage
     End Sub
 
     Private Sub bwCapture_RunWorkerCompleted(ByVal sender As Object, ByVal e As ComponentModel.RunWorkerCompletedEventArgs) Handles bwCapture.RunWorkerCompleted
+        If _selectedScanner IsNot Nothing Then RemoveHandler _selectedScanner.Preview, AddressOf scanner_Preview
         FinishCapturing()
     End Sub
 

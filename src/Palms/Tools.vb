@@ -20,6 +20,7 @@ Class Tools
 		Dim e As NFExtractor = Extractor
 		Dim s As Settings = Settings.Default
 		s.ExtractorMinimalMinutiaeCount = e.MinMinutiaCount
+		s.ExtractorUseQuality = e.UseQuality
 		s.ExtractorReturnedImage = e.ReturnedImage
 		s.ExtractorRidgeCounts = e.ExtractedRidgeCounts
 		s.Save()

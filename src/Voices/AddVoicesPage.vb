@@ -237,8 +237,8 @@ Namespace Voices
 			End If
 			Dim isExtractionStarted As Boolean = False
 			Try
-				' A null sample before extraction has begun does not end the loop; it simply reads
-				' again.
+				' A null sample from the microphone before extraction has begun does not end the
+				' loop; it simply reads again.
 				While Not worker.CancellationPending
 					Dim soundSample As Sound.NSoundBuffer = Nothing
 					Try
@@ -300,6 +300,9 @@ Namespace Voices
 							_phraseToCapture = Nothing
 							Return
 						End If
+						' The end of a sound file ends the worker too, also when the extraction
+						' ended before it.
+						If Not args.IsFromMicrophone Then Return
 
 					Finally
 						If soundSample IsNot Nothing Then
@@ -336,7 +339,7 @@ Namespace Voices
 			_tickCount = 0
 			' One progress step per timer tick. For example, 10000 ms with a 1000 ms interval
 			' gives Maximum 10.
-			pbStatus.Maximum = CInt((_maxCaptureInterval / CDbl(timer.Interval)) + IIf(_maxCaptureInterval Mod timer.Interval <> 0, 1, 0))
+			pbStatus.Maximum = CInt((_maxCaptureInterval \ timer.Interval) + IIf(_maxCaptureInterval Mod timer.Interval <> 0, 1, 0))
 			pbStatus.Value = 0
 			gbSource.Enabled = False
 			gbPhrase.Enabled = gbSource.Enabled
