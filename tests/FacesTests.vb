@@ -105,12 +105,7 @@ Public Class FacesTests
 	Public Sub VideoFilePlaysCapturesPausesAndSeeks()
 		Open(WizardScenario.Enroll, Nothing)
 		Click(Ctl(Of RadioButton)("rbVideo"))
-		Dim frames As New List(Of Bitmap)()
-		For i As Integer = 1 To 40
-			frames.Add(NoiseImage(100 + i, 64, 64))
-		Next
-		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(frames, 10))
-		Click(Ctl(Of Button)("btnOpenFile"))
+		OpenVideo(40, 100)
 		Dim position As TrackBar = Ctl(Of TrackBar)("trbPosition")
 		Assert.Equal(4000, position.Maximum)
 
@@ -144,8 +139,7 @@ Public Class FacesTests
 	Public Sub PlayAfterTheEndOrStopReplaysTheVideoFromTheStart()
 		Open(WizardScenario.Enroll, Nothing)
 		Click(Ctl(Of RadioButton)("rbVideo"))
-		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(1, 10).Select(Function(i) NoiseImage(100 + i, 64, 64)).ToList(), 10))
-		Click(Ctl(Of Button)("btnOpenFile"))
+		OpenVideo(10, 100)
 		Dim position As TrackBar = Ctl(Of TrackBar)("trbPosition")
 		Dim stopped As Func(Of Boolean) = Function() Not Ctl(Of Button)("btnCapture").Enabled
 		Assert.True(WaitFor(stopped))
@@ -169,8 +163,7 @@ Public Class FacesTests
 	Public Sub VideoOpenedWhileAnotherIsPausedPlays()
 		Open(WizardScenario.Enroll, Nothing)
 		Click(Ctl(Of RadioButton)("rbVideo"))
-		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(1, 20).Select(Function(i) NoiseImage(100 + i, 64, 64)).ToList(), 10))
-		Click(Ctl(Of Button)("btnOpenFile"))
+		OpenVideo(20, 100)
 		Dim position As TrackBar = Ctl(Of TrackBar)("trbPosition")
 		Assert.True(WaitFor(Function() position.Value > 0))
 		Click(Ctl(Of Button)("btnPause"))
@@ -183,13 +176,21 @@ Public Class FacesTests
 									  Click(Ctl(Of Button)("btnPause"))
 								  End Sub
 		watchdog.Start()
-		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(1, 10).Select(Function(i) NoiseImage(200 + i, 64, 64)).ToList(), 10))
-		Click(Ctl(Of Button)("btnOpenFile"))
+		OpenVideo(10, 200)
 		watchdog.Dispose()
 		Assert.False(waited)
 		Assert.Equal(1000, position.Maximum)
 		Assert.True(WaitFor(Function() position.Value > 0))
 		Assert.Empty(_messages)
+	End Sub
+
+	''' <summary>
+	''' Opens, through the page's file dialog, a video of count 64x64 noise frames (seeds after
+	''' seed), each shown for 100 ms.
+	''' </summary>
+	Private Sub OpenVideo(ByVal count As Integer, ByVal seed As Integer)
+		AnswerFileDialog(Ctl(Of OpenFileDialog)("openFileDialog"), WriteGif(Enumerable.Range(seed + 1, count).Select(Function(i) NoiseImage(i, 64, 64)).ToList(), 10))
+		Click(Ctl(Of Button)("btnOpenFile"))
 	End Sub
 
 	''' <summary>

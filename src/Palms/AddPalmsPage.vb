@@ -358,7 +358,6 @@ Partial Public Class AddPalmsPage
         While bwCapture.IsBusy
             Application.DoEvents()
         End While
-        RemoveHandler _selectedScanner.Preview, AddressOf scanner_Preview
         FinishCapturing()
     End Sub
 
