@@ -276,7 +276,7 @@ Public Class ClusterClient
         End Try
     End Function
 
-    Protected Sub OnIdentificationprogressChanged(ByVal percents As Integer, ByVal templatesFound As Integer)
+    Protected Sub OnIdentificationProgressChanged(ByVal percents As Integer, ByVal templatesFound As Integer)
         ' IdentificationProgressChangedEvent is the hidden backing field VB generates for the
         ' event; it is Nothing while nobody is subscribed. Repeated percentages are dropped, so
         ' subscribers see each value at most once in a row.
@@ -303,7 +303,7 @@ Public Class ClusterClient
                 Throw New Exception("Could not connect to server. Please check if server is running and is configured properly.")
             End Try
             Dim result As ClusterStatusCode
-            Dim progressRequester As ClientPacket
+            Dim progressRequest As ClientPacket
             Dim resultDelete As ClientPacket
             Dim resultRequest As ClientPacket
             Dim received As ClientPacketReceived
@@ -311,18 +311,18 @@ Public Class ClusterClient
             Dim retryCounter As Integer = 0
 
             Do
-                progressRequester = ClientPacket.CreateProgressRequest(matchingTask.taskId)
-                Dim prpr As ClientPacketReceived = Nothing
-                result = comm.SendReceivePacket(progressRequester, prpr)
+                progressRequest = ClientPacket.CreateProgressRequest(matchingTask.taskId)
+                Dim progressResponse As ClientPacketReceived = Nothing
+                result = comm.SendReceivePacket(progressRequest, progressResponse)
 
                 ' Each packet is destroyed before its status is checked, so it is freed even when
                 ' CheckClusterStatusCode throws.
-                progressRequester.DestroyPacket()
+                progressRequest.DestroyPacket()
                 CheckClusterStatusCode(result)
 
-                result = prpr.GetTaskProgress(progress, resultCount)
+                result = progressResponse.GetTaskProgress(progress, resultCount)
 
-                prpr.DestroyPacket()
+                progressResponse.DestroyPacket()
                 CheckClusterStatusCode(result)
 
                 ' A negative progress value means the server gave up on the task. Any other value
@@ -334,7 +334,7 @@ Public Class ClusterClient
                 ElseIf progress <> 100 Then
                     ' templatesFound is always passed as 0 here, even though resultCount is known
                     ' at this point.
-                    OnIdentificationprogressChanged(progress, 0)
+                    OnIdentificationProgressChanged(progress, 0)
                     Thread.Sleep(100)
                 End If
                 retryCounter += 1

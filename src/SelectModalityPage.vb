@@ -475,9 +475,9 @@ Public Partial Class SelectModalityPage
 					Using nImage8 As NGrayscaleImage = nImage.ToGrayscale()
 						Dim details As NleDetectionDetails = Nothing
 						Dim status As NleExtractionStatus
-						Dim template2 As NLTemplate = extractor.Extract(nImage8, details, status)
+						Dim faceTemplate As NLTemplate = extractor.Extract(nImage8, details, status)
 						If status <> NleExtractionStatus.TemplateCreated Then Throw New SampleException(String.Format("Face extraction failed, reason: {0}", status))
-						WizardData.NewFaces.Add(New Faces.FaceRecord(template2, TryCast(nImage.Clone, NImage), New NleDetectionDetails() {details}))
+						WizardData.NewFaces.Add(New Faces.FaceRecord(faceTemplate, TryCast(nImage.Clone, NImage), New NleDetectionDetails() {details}))
 					End Using
 				End Using
 			Next faceView

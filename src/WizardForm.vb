@@ -379,7 +379,7 @@ Public Class WizardForm
 	Private Sub tvPages_DrawNode(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawTreeNodeEventArgs) Handles tvPages.DrawNode
 
 		Dim gfx As Graphics = e.Graphics
-		Dim selectedNode As TreeNode = e.Node
+		Dim node As TreeNode = e.Node
 		' The tree is owner-drawn, and the selected node swaps the background and text
 		' colours.
 		Dim selected As Boolean = (e.State And TreeNodeStates.Selected) = TreeNodeStates.Selected
@@ -392,7 +392,7 @@ Public Class WizardForm
 		Using foreBrush As System.Drawing.Brush = New SolidBrush(CType(IIf(selected, SystemColors.MenuBar, SystemColors.MenuText), Color))
 			Using sf As StringFormat = New StringFormat
 				sf.Alignment = StringAlignment.Center
-				gfx.DrawString(selectedNode.Text, tvPages.Font, foreBrush, e.Bounds, sf)
+				gfx.DrawString(node.Text, tvPages.Font, foreBrush, e.Bounds, sf)
 			End Using
 		End Using
 	End Sub

@@ -43,7 +43,7 @@ Namespace Common
 			End Set
 		End Property
 
-		Private Sub trackZoom_Scroll(ByVal sender As Object, ByVal e As EventArgs) Handles trackZoom.ValueChanged
+		Private Sub trackZoom_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles trackZoom.ValueChanged
 			If Not _updating Then numUpDown.Value = trackZoom.Value
 		End Sub
 

@@ -234,10 +234,10 @@ Partial Public Class ExtractorParametersPanel
 	Public Sub LoadSettings() Implements SettingsPanelInterface.LoadSettings
 		Dim detectAllFeatures As Boolean
 		Dim enrollSize As NleTemplateSize
-		Dim detectionSize As NleTemplateSize
+		Dim identificationSize As NleTemplateSize
 		' Template sizes and the detect flag come from Tools, while the remaining values come from
 		' the shared extractor.
-		Tools.LoadExtractorSettings(enrollSize, detectionSize, detectAllFeatures)
+		Tools.LoadExtractorSettings(enrollSize, identificationSize, detectAllFeatures)
 		Dim extractor As NLExtractor = Tools.Extractor
 		' There is no Try here. A value outside a control's Minimum and Maximum makes the
 		' NumericUpDown throw, and when called from the constructor that stops the panel from
@@ -248,7 +248,7 @@ Partial Public Class ExtractorParametersPanel
 		MaximalIOD = extractor.MaxIod
 		MaxRollAngleDeviation = extractor.MaxRollAngleDeviation
 		EnrollTemplateSize = enrollSize
-		IdentificationTemplateSize = detectionSize
+		IdentificationTemplateSize = identificationSize
 		chbFavorLargestFace.Checked = extractor.FavorLargestFace
 		chbUseLivenessCheck.Checked = extractor.UseLivenessCheck
 		nudLivenessThreshold.Value = Convert.ToDecimal(extractor.LivenessThreshold)

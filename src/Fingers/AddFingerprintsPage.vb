@@ -745,8 +745,8 @@ Partial Public Class AddFingerprintsPage
 		' thread runs the call. The UI thread must therefore keep pumping messages while a worker
 		' runs.
 		If cbImpression.InvokeRequired Then
-			Dim getRolled As GetSelectedImpressionDel = AddressOf GetSelectedImpression
-			Dim res = cbImpression.BeginInvoke(getRolled)
+			Dim getImpression As GetSelectedImpressionDel = AddressOf GetSelectedImpression
+			Dim res = cbImpression.BeginInvoke(getImpression)
 			Return CType((cbImpression.EndInvoke(res)), NFImpressionType)
 		Else
 			Dim impression As NFImpressionType = NFImpressionType.Unknown
@@ -761,18 +761,18 @@ Partial Public Class AddFingerprintsPage
 		' Off the UI thread this only queues the update and returns. The capture loop works out
 		' its own impression type and does not wait for the list to change.
 		If cbImpression.InvokeRequired Then
-			Dim setRolled As SetImpressionsListDel = AddressOf SetImpressionsList
-			cbImpression.BeginInvoke(setRolled, New Object() {roll})
+			Dim setImpressions As SetImpressionsListDel = AddressOf SetImpressionsList
+			cbImpression.BeginInvoke(setImpressions, New Object() {roll})
 		Else
 			If _fromFile Then
-				Dim filter = TryCast(cbImpression.SelectedItem, Wrapper(Of NFImpressionType))
+				Dim currentImpression = TryCast(cbImpression.SelectedItem, Wrapper(Of NFImpressionType))
 				Dim selectedImpression As Wrapper(Of NFImpressionType)
 				' The current choice is kept only if its rolled flag matches roll. Otherwise the
 				' nonlive-scan type of that kind is used.
-				If filter Is Nothing OrElse filter IsNot Nothing AndAlso NBiometricTypes.IsImpressionTypeRolled(filter.Value) <> roll Then
+				If currentImpression Is Nothing OrElse currentImpression IsNot Nothing AndAlso NBiometricTypes.IsImpressionTypeRolled(currentImpression.Value) <> roll Then
 					selectedImpression = CType((IIf(roll, Tools.WrapNFImpressionType(NFImpressionType.NonliveScanRolled), Tools.WrapNFImpressionType(NFImpressionType.NonliveScanPlain))), Wrapper(Of NFImpressionType))
 				Else
-					selectedImpression = filter
+					selectedImpression = currentImpression
 				End If
 				cbImpression.Items.Clear()
 				For Each impression As NFImpressionType In [Enum].GetValues(GetType(NFImpressionType))
@@ -1593,23 +1593,23 @@ Partial Public Class AddFingerprintsPage
 				End If
 
 				' If that slap has not been captured yet, there is nothing to compare against.
-				Dim rolledSegments = TryCast(fSelector.Slaps(slapsPosition).Record, SegmentedFingerRecord)
-				If rolledSegments Is Nothing Then
+				Dim slapSegments = TryCast(fSelector.Slaps(slapsPosition).Record, SegmentedFingerRecord)
+				If slapSegments Is Nothing Then
 					Return False
 				End If
-				For Each rollSeg In rolledSegments.SegmentedFingers
-					If rollSeg.Template.Position <> pos Then
+				For Each slapSegment In slapSegments.SegmentedFingers
+					If slapSegment.Template.Position <> pos Then
 						Continue For
 					End If
-					Dim plainFinger As NFRecord = context.Records(0)
-					Dim rolledFinger As Neurotec.Biometrics.NFRecord = rollSeg.Template
+					Dim rolledFinger As NFRecord = context.Records(0)
+					Dim plainFinger As Neurotec.Biometrics.NFRecord = slapSegment.Template
 					Dim details As NMatchingDetails = Nothing
 					' A score of 0 from Verify is taken to mean "not the same finger".
-					If _localMatcher.Verify(plainFinger.Save(), rolledFinger.Save(), details) = 0 Then
+					If _localMatcher.Verify(rolledFinger.Save(), plainFinger.Save(), details) = 0 Then
 						msg = String.Format("Rolled finger[{0}] are not the same as plain finger[{0}] from finger[{1}]", pos, slapsPosition)
 						Return True
 					End If
-				Next rollSeg
+				Next slapSegment
 			Else
 				If currentFinger.IsSingleFinger Then
 					Dim plainFinger = context.Records(0)

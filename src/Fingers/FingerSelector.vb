@@ -495,14 +495,14 @@ Partial Public Class FingerSelector
 				' Paths inside the group labelled "Fingers" get the Ex positions: a title "Index"
 				' maps to IndexFingerEx (32) there and to IndexFinger (2) elsewhere. Thumb is
 				' handled apart because "ThumbFinger" is no enum name.
-				Dim isCurreangeFinger As Boolean = path.Owner.Title = "Fingers"
+				Dim isSlapFinger As Boolean = path.Owner.Title = "Fingers"
 				If path.Owner.Title IsNot Nothing Then
 					Dim pos As PositionEx = PositionEx.Unknown
 					If path.Title = "Thumb" Then
-						pos = CType(IIf(isCurreangeFinger, PositionEx.ThumbEx, PositionEx.Thumb), PositionEx)
+						pos = CType(IIf(isSlapFinger, PositionEx.ThumbEx, PositionEx.Thumb), PositionEx)
 					Else
 						'add finger ex position only if finger is from slap
-						pos = ParsePosition(path.Title & CStr(IIf(isCurreangeFinger, "FingerEx", "Finger")))
+						pos = ParsePosition(path.Title & CStr(IIf(isSlapFinger, "FingerEx", "Finger")))
 					End If
 					path.Position = pos
 					' Only the first path with a given position is registered in items. Later
@@ -1093,14 +1093,14 @@ Partial Public Class FingerSelector
 
 		Protected items As New System.Collections.Generic.Dictionary(Of NFPosition, Finger)()
 
-		Friend Sub AddInternal(ByVal ParamArray records As Finger())
-			For Each rec As Finger In records
+		Friend Sub AddInternal(ByVal ParamArray fingers As Finger())
+			For Each finger As Finger In fingers
 				' Index is the count before insertion, that is, the insertion order.
 				' Dictionary.Add throws on a repeated position.
-				rec.Index = items.Count
-				rec.Owner = Me
-				items.Add(rec.Position, rec)
-			Next rec
+				finger.Index = items.Count
+				finger.Owner = Me
+				items.Add(finger.Position, finger)
+			Next finger
 		End Sub
 
 
@@ -1120,17 +1120,17 @@ Partial Public Class FingerSelector
 
 		Default Public ReadOnly Property Item(ByVal index As Integer) As Finger
 			Get
-				Dim eesum As System.Collections.Generic.IEnumerator(Of Finger) = items.Values.GetEnumerator()
-				eesum.MoveNext()
+				Dim enumerator As System.Collections.Generic.IEnumerator(Of Finger) = items.Values.GetEnumerator()
+				enumerator.MoveNext()
 				' Walks the values to the index-th one; an index past the end throws
 				' ArgumentOutOfRangeException.
 				While index > 0
 					index -= 1
-					If Not eesum.MoveNext() Then
+					If Not enumerator.MoveNext() Then
 						Throw New ArgumentOutOfRangeException("index")
 					End If
 				End While
-				Return eesum.Current
+				Return enumerator.Current
 			End Get
 		End Property
 
@@ -1457,9 +1457,9 @@ Partial Public Class FingerSelector
 					If TypeOf finger Is MultiFinger Then
 						Dim mFinger As MultiFinger = TryCast(finger, MultiFinger)
 						For Each pos As NFPosition In mFinger.InnerFingers
-							Dim self As Finger = _fingers(pos)
-							If self IsNot Nothing Then
-								self.Highlight = finger.Highlight
+							Dim singleFinger As Finger = _fingers(pos)
+							If singleFinger IsNot Nothing Then
+								singleFinger.Highlight = finger.Highlight
 							End If
 						Next pos
 					Else

@@ -61,22 +61,22 @@ Namespace Fingers
 		Private _innerFingers As Dictionary(Of NFPosition, InnerFinger)
 
 		''' <summary>
-		''' isAnyUnamputated stays True only when every inner finger is amputated. The container
+		''' allAmputated stays True only when every inner finger is amputated. The container
 		''' becomes amputated when all inner fingers are, and un-amputated when any is not.
 		''' Otherwise OnChange reports the changed inner finger's state.
 		''' </summary>
 		Private Sub stateChanged(finger As InnerFinger)
 			Dim isOneAmputated As Boolean = finger.Amputated
-			Dim isAnyUnamputated As Boolean = True
+			Dim allAmputated As Boolean = True
 			For Each inner As InnerFinger In Me._innerFingers.Values
 				If Not inner.Amputated Then
-					isAnyUnamputated = False
+					allAmputated = False
 					Exit For
 				End If
 			Next
-			If (Me.Amputated AndAlso (Not isAnyUnamputated)) Then
+			If (Me.Amputated AndAlso (Not allAmputated)) Then
 				MyBase.Amputated = False
-			ElseIf (Not Me.Amputated AndAlso isAnyUnamputated) Then
+			ElseIf (Not Me.Amputated AndAlso allAmputated) Then
 				' Going through the base setter also clears the record and deselects.
 				MyBase.Amputated = True
 			Else

@@ -50,41 +50,41 @@ Partial Public Class RemoteMatcherParametersPanel
     End Property
 
     Public Sub SaveSettings() Implements SettingsPanelInterface.SaveSettings
-        Dim set1 As Settings = Settings.Default
-        set1.UseResultsLimit = chbResultsLimit.Checked
-        set1.ResultsLimit = CInt(nudResultsLimit.Value)
-        set1.TaskMode = TaskMode
-        set1.Query = tbQueryString.Text
+        Dim appSettings As Settings = Settings.Default
+        appSettings.UseResultsLimit = chbResultsLimit.Checked
+        appSettings.ResultsLimit = CInt(nudResultsLimit.Value)
+        appSettings.TaskMode = TaskMode
+        appSettings.Query = tbQueryString.Text
 
-        set1.Save()
+        appSettings.Save()
     End Sub
 
     Public Sub LoadSettings() Implements SettingsPanelInterface.LoadSettings
-        Dim set1 As Settings = Settings.Default
+        Dim appSettings As Settings = Settings.Default
 
         ' Each value is restored in its own Try so one bad stored value falls back to its default
         ' without skipping the rest. For example, a stored ResultsLimit of 0 is below Minimum 1,
         ' so setting Value throws and 100 is used.
         Try
-            chbResultsLimit.Checked = set1.UseResultsLimit
+            chbResultsLimit.Checked = appSettings.UseResultsLimit
         Catch
             chbResultsLimit.Checked = False
         End Try
 
         Try
-            nudResultsLimit.Value = set1.ResultsLimit
+            nudResultsLimit.Value = appSettings.ResultsLimit
         Catch
             nudResultsLimit.Value = 100
         End Try
 
         Try
-            TaskMode = set1.TaskMode
+            TaskMode = appSettings.TaskMode
         Catch
             TaskMode = ClusterTaskMode.Normal
         End Try
 
         Try
-            tbQueryString.Text = set1.Query
+            tbQueryString.Text = appSettings.Query
         Catch
             tbQueryString.Text = "SELECT node_id, dbid FROM node_tbl"
         End Try

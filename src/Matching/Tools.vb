@@ -2,28 +2,28 @@ Imports Neurotec.Biometrics
 Namespace Matching
 Friend Class Tools
     Public Shared Sub LoadMatcherSettings(ByVal matcher As NMatcher)
-        Dim set1 As Settings = Settings.Default
+        Dim appSettings As Settings = Settings.Default
 
         ' Each assignment is tried separately, so a missing or rejected stored value keeps the
         ' matcher's current setting.
         Try
-            matcher.MatchingThreshold = set1.MatchingThreshold
+            matcher.MatchingThreshold = appSettings.MatchingThreshold
         Catch
         End Try
 
         Try
-            matcher.FusionType = set1.FusionType
+            matcher.FusionType = appSettings.FusionType
         Catch
         End Try
 
     End Sub
 
     Public Shared Sub SaveMatcherSettings(ByVal matcher As NMatcher)
-        Dim set1 As Settings = Settings.Default
+        Dim appSettings As Settings = Settings.Default
 
-        set1.MatchingThreshold = matcher.MatchingThreshold
-        set1.FusionType = matcher.FusionType
-        set1.Save()
+        appSettings.MatchingThreshold = matcher.MatchingThreshold
+        appSettings.FusionType = matcher.FusionType
+        appSettings.Save()
     End Sub
 
 End Class

@@ -88,7 +88,7 @@ Namespace Voices
 			AddHandler backgroundWorker.RunWorkerCompleted, AddressOf backgroundWorker_RunWorkerCompleted
 		End Sub
 
-		Private Sub AddFacesPage_PageClosed(ByVal page As WizardPage) Handles MyBase.PageClosed
+		Private Sub AddVoicesPage_PageClosed(ByVal page As WizardPage) Handles MyBase.PageClosed
 			Me.CancelCapture()
 			RemoveHandler _deviceManager.DeviceAdded, AddressOf devMan_DeviceAdded
 			RemoveHandler _deviceManager.DeviceRemoved, AddressOf devMan_DeviceRemoved
@@ -103,7 +103,7 @@ Namespace Voices
 		''' page is shown. Checking a radio button starts capture through its CheckedChanged
 		''' handler.
 		''' </summary>
-		Private Sub AddFacesPage_PageOpened(ByVal page As WizardPage, ByVal canceled As Boolean) Handles MyBase.PageOpened
+		Private Sub AddVoicesPage_PageOpened(ByVal page As WizardPage, ByVal canceled As Boolean) Handles MyBase.PageOpened
 			AddHandler _wizard.ClickNext, AddressOf wizard_ClickNext
 			AddHandler _wizard.ClickCancel, AddressOf wizard_ClickCancel
 			AddHandler _wizard.ClickSettings, AddressOf wizard_ClickSettings
