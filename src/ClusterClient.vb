@@ -554,7 +554,7 @@ Public Class ClusterClient
 
                     ' Success, Error, Warning and ServerNotReady all leave the loop; Error,
                     ' Warning and ServerNotReady end it by throwing.
-                    Select Case CType(res, ClusterInsertDeleteResult)
+                    Select Case res
                         Case ClusterInsertDeleteResult.ServerNotReady
                             Throw New SampleException(String.Format("Failed to complete insert task as server is not yet ready"))
                         Case ClusterInsertDeleteResult.Pending
@@ -641,7 +641,7 @@ Public Class ClusterClient
 
                     CheckClusterStatusCode(result)
 
-                    Select Case CType(res, ClusterInsertDeleteResult)
+                    Select Case res
                         Case ClusterInsertDeleteResult.Pending
                             Thread.Sleep(100)
                             ' Continue Do jumps to the Loop While test, where res is still

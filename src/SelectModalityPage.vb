@@ -414,7 +414,7 @@ Public Partial Class SelectModalityPage
 				Using nImage As NImage = fingerView.ToNImage
 					Using nImage8 As NGrayscaleImage = nImage.ToGrayscale()
 						Dim status As NfeExtractionStatus
-						Dim fingerRecord As New Fingers.FingerRecord(CType(Nothing, NFRecord), CType(Nothing, NImage), CType(Nothing, NImage))
+						Dim fingerRecord As New Fingers.FingerRecord(Nothing, Nothing, Nothing)
 						' The source images are disposed at End Using, so clones are stored.
 						' OriginalImage keeps the unconverted image, and Image keeps the grayscale
 						' copy used for extraction.
@@ -496,7 +496,7 @@ Public Partial Class SelectModalityPage
 
 		If Not template.Fingers Is Nothing Then
 			For Each record As NFRecord In template.Fingers.Records
-				WizardData.NewFingers.Add(New Fingers.FingerRecord(record, CType(Nothing, NImage), CType(Nothing, NImage)))
+				WizardData.NewFingers.Add(New Fingers.FingerRecord(record, Nothing, Nothing))
 			Next record
 		End If
 
@@ -527,9 +527,7 @@ Public Partial Class SelectModalityPage
 	End Function
 
 	Private Function LoadNTemplate(ByVal bytes() As Byte) As Boolean
-		Dim template As New NTemplate(bytes)
-
-		Return LoadNTemplate(template)
+		Return LoadNTemplate(New NTemplate(bytes))
 	End Function
 
 #End Region

@@ -393,8 +393,7 @@ Public Partial Class SummaryPage
         Dim databaseForm As New LocalDatabaseBrowserForm()
         databaseForm.ShowItems(WizardData.LocalDatabase)
         If databaseForm.ShowDialog(Me) = DialogResult.OK Then
-            Dim selectedItem = databaseForm.GetSelectedDBID()
-            tbTemplateId.Text = selectedItem
+            tbTemplateId.Text = databaseForm.GetSelectedDBID()
         End If
     End Sub
 
@@ -410,9 +409,8 @@ Public Partial Class SummaryPage
         If _selectedRecord Is Nothing Or _selectedRecord.Image Is Nothing Then
             Return
         End If
-        Dim r = _selectedRecord
         ' The record's text is offered as the default file name.
-        saveImageDialog.FileName = r.ToString()
+        saveImageDialog.FileName = _selectedRecord.ToString()
         If saveImageDialog.ShowDialog() = DialogResult.OK Then
             Try
                 Dim image As NImage = _selectedRecord.Image

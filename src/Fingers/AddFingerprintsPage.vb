@@ -1063,7 +1063,7 @@ Partial Public Class AddFingerprintsPage
 		Dim position As NFPosition = context.Position
 		Dim image As NGrayscaleImage = context.Image
 		Dim impression As NFImpressionType = context.Impression
-		context.OriginalImage = TryCast(((CType(image, NObject)).Clone()), NImage)
+		context.OriginalImage = TryCast(image.Clone(), NImage)
 		If NBiometricTypes.IsPositionSingleFinger(position) Then
 			Dim res As NFRecord = Extract(position, impression, image)
 			context.Records = New NFRecord() {res}
@@ -1401,7 +1401,7 @@ Partial Public Class AddFingerprintsPage
 	''' </summary>
 	Private Function SetRecordFromContext(context As ExtractTaskContext) As FingerRecord
 		If context.Segments Is Nothing Then
-			Return New FingerRecord(context.Records(0), context.OriginalImage, CType((context.Image), NImage))
+			Return New FingerRecord(context.Records(0), context.OriginalImage, context.Image)
 		Else
 			Dim children = New FingerRecord(context.Records.Length - 1) {}
 			For i As Integer = 0 To context.Records.Length - 1

@@ -148,8 +148,7 @@ Partial Public Class ExtractorParametersPanel
 		Get
 			' The control shows no decimals and runs from 0 to 255, so the rounding conversion
 			' yields a whole count in that range.
-			Dim value As Integer = Convert.ToInt32(nudMinimalMinutiaCount.Value)
-			Return value
+			Return Convert.ToInt32(nudMinimalMinutiaCount.Value)
 		End Get
 		Set
 			nudMinimalMinutiaCount.Value = value
@@ -309,8 +308,7 @@ Partial Public Class ExtractorParametersPanel
 	Public Sub LoadSettings() Implements SettingsPanelInterface.LoadSettings
 		Tools.LoadExtractorSettings()
 		Me.chbCheckForDuplicates.Checked = Tools.CheckForDuplicatedFingerprintsDuringEnrollment
-		Dim extractor As NFExtractor = Tools.Extractor
-		UpdateSettingsUsingExtractor(extractor)
+		UpdateSettingsUsingExtractor(Tools.Extractor)
 	End Sub
 
 	''' <summary>

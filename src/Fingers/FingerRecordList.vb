@@ -137,8 +137,7 @@ Namespace Fingers
 				If value < 0 OrElse value >= treeView.Nodes.Count Then
 					treeView.SelectedNode = Nothing
 				Else
-					Dim node As TreeNode = treeView.Nodes(value)
-					treeView.SelectedNode = node
+					treeView.SelectedNode = treeView.Nodes(value)
 				End If
 			End Set
 		End Property

@@ -286,7 +286,7 @@ Partial Public Class FingerSelector
 			Next finger
 			For Each palm As Palm In _palms
 				If palm.Record IsNot Nothing Then
-					list.Add(CType(palm.Record, FingerRecord))
+					list.Add(palm.Record)
 				End If
 			Next palm
 			Return list.ToArray()
@@ -642,8 +642,7 @@ Partial Public Class FingerSelector
 		Public Function HitTest(ByVal point As Point, ByVal position As PositionEx) As Boolean
 			If xmlDraw Then
 				Dim correctedPoint As Point = TransformPoint(point)
-				Dim isOver As Boolean = items.ContainsKey(position) AndAlso items(position).HitTest(correctedPoint)
-				Return isOver
+				Return items.ContainsKey(position) AndAlso items(position).HitTest(correctedPoint)
 			Else
 				Return False
 			End If

@@ -122,10 +122,10 @@ Namespace Fingers
 					' larger of the two ratios, applies to both axes. For example, an 800x600
 					' image in a 400x400 box gives ratios 2 and 1.5, so the scale is 2. The drawn
 					' size is then 400x300, and yOffset is (400 - 300) / 2 = 50.
-					yScale = CSng(Math.Max(CSng(img.Width) / box.ClientSize.Width, CSng(img.Height) / box.ClientSize.Height))
+					yScale = Math.Max(CSng(img.Width) / box.ClientSize.Width, CSng(img.Height) / box.ClientSize.Height)
 					xScale = yScale
-					xOffset = CSng((box.ClientSize.Width - (CSng(img.Width) / xScale)) / 2)
-					yOffset = CSng((box.ClientSize.Height - (CSng(img.Height) / yScale)) / 2)
+					xOffset = (box.ClientSize.Width - (CSng(img.Width) / xScale)) / 2
+					yOffset = (box.ClientSize.Height - (CSng(img.Height) / yScale)) / 2
 					For i As Integer = 0 To _segments.Count - 1
 						' There are five points because the last one repeats TopLeft. DrawLines
 						' does not close the shape by itself, and without the repeat the left edge
@@ -142,8 +142,8 @@ Namespace Fingers
 						For j As Integer = 0 To points.Length - 1
 							points(j).X /= xScale
 							points(j).Y /= yScale
-							points(j).X += CSng(xOffset)
-							points(j).Y += CSng(yOffset)
+							points(j).X += xOffset
+							points(j).Y += yOffset
 						Next
 
 						Using pen As New Pen(Color.Red)

@@ -354,7 +354,7 @@ Partial Public Class AddIrisesPage
                         End If
                         Dim task As New ExtractTaskContext
                         task.IrisView = GetViewByPosition(unscanned, attribute.Position)
-                        Using cropped As NImage = CType(grayImage, NImage).Crop(CUInt(attribute.BoundingRect.Left), CUInt(attribute.BoundingRect.Top), CUInt(attribute.BoundingRect.Width), CUInt(attribute.BoundingRect.Height))
+                        Using cropped As NImage = grayImage.Crop(CUInt(attribute.BoundingRect.Left), CUInt(attribute.BoundingRect.Top), CUInt(attribute.BoundingRect.Width), CUInt(attribute.BoundingRect.Height))
                             task.Image = cropped.ToGrayscale()
                         End Using
                         task.Position = attribute.Position

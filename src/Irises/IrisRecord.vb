@@ -39,8 +39,7 @@ Public Class IrisRecord
         ' The Irises part is created on demand. The record goes in as a copy, so this object still
         ' owns _irisRecord and disposes it.
         If (tmpl.Irises Is Nothing) Then tmpl.AddIrises()
-        Dim nTemplate = tmpl.Irises
-        If (_irisRecord IsNot Nothing) Then nTemplate.Records.AddCopy(_irisRecord)
+        If (_irisRecord IsNot Nothing) Then tmpl.Irises.Records.AddCopy(_irisRecord)
     End Sub
 
     Public Overrides Function CreateView(ByVal hostPanel As System.Windows.Forms.Panel) As Object

@@ -14,8 +14,8 @@ Partial Public Class GeneralParametersPanel
 	Public Sub New()
 		InitializeComponent()
 
-		cbMatchingThreshold.Items.AddRange(DirectCast(matchingThresholds, Object()))
-		cbFusionType.Items.AddRange(DirectCast(fusionTypes, Object()))
+		cbMatchingThreshold.Items.AddRange(matchingThresholds)
+		cbFusionType.Items.AddRange(fusionTypes)
 
 		' Runs after both lists are filled so that there are items to select.
 		LoadSettings()

@@ -45,8 +45,7 @@ Public Partial Class ExtractorParametersPanel
 
     Private Property MinimalMinutiaeCount() As Integer
         Get
-            Dim count As Integer = Convert.ToInt32(nudMinimalMinutiaCount.Value)
-            Return count
+            Return Convert.ToInt32(nudMinimalMinutiaCount.Value)
         End Get
         Set(value As Integer)
             nudMinimalMinutiaCount.Value = value

@@ -33,8 +33,7 @@ Partial Public Class MatcherParametersPanel
     ''' </summary>
     Private Property MaximalRotation() As Byte
         Get
-            Dim rotation As Integer = Convert.ToInt32(nudMaxRotation.Value)
-            Return Utilities.MaximalRotationFromDegrees(rotation)
+            Return Utilities.MaximalRotationFromDegrees(Convert.ToInt32(nudMaxRotation.Value))
         End Get
         Set(value As Byte)
             nudMaxRotation.Value = Utilities.MaximalRotationToDegrees(value)

@@ -438,8 +438,7 @@ Namespace Voices
 
 		Private Sub btnOpenFile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOpenFile.Click
 			Me.CancelCapture()
-			Dim result As DialogResult = openFileDialog.ShowDialog()
-			If result = DialogResult.OK Then
+			If openFileDialog.ShowDialog() = DialogResult.OK Then
 				Me.lblFilename.Text = openFileDialog.FileName
 			Else
 				Me.lblFilename.Text = String.Empty
@@ -625,8 +624,7 @@ Namespace Voices
 					Next format
 					Dim currentFormat As NMediaFormat = Me._microphone.GetCurrentFormat()
 					If currentFormat IsNot Nothing Then
-						Dim index As Integer = cbFormats.Items.IndexOf(currentFormat)
-						If index = -1 Then
+						If cbFormats.Items.IndexOf(currentFormat) = -1 Then
 							cbFormats.Items.Add(currentFormat)
 						End If
 						cbFormats.SelectedItem = currentFormat

@@ -38,9 +38,8 @@ Public Class VoiceRecord
 			tmpl.AddVoices()
 		End If
 
-		Dim nsTemplate As NSTemplate = tmpl.Voices
 		If _voiceRecord IsNot Nothing Then
-			nsTemplate.Records.AddCopy(_voiceRecord)
+			tmpl.Voices.Records.AddCopy(_voiceRecord)
 		End If
 	End Sub
 
