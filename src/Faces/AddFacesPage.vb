@@ -449,7 +449,7 @@ Public Partial Class AddFacesPage
         SyncLock _readerLock
             If _videoReader IsNot Nothing Then
                 If trbPosition.Value = 0 Then
-                    _videoReader.Position = TimeSpan.FromMilliseconds(0)
+                    _videoReader.Position = TimeSpan.Zero
                 Else
                     ' A nonzero value seeks one millisecond earlier; for example, 1500 seeks to
                     ' 1499 ms.

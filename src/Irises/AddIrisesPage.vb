@@ -389,7 +389,7 @@ Partial Public Class AddIrisesPage
                         ' A scanner that reports no supported positions is asked for position 0
                         ' instead of the view's position.
                         Dim posToUse As NEPosition = CType(
-                            IIf(scannerPositions.Length > 0, currentIris.Position, CType(0, NEPosition)),
+                            IIf(scannerPositions.Length > 0, currentIris.Position, NEPosition.Unknown),
                             NEPosition)
                         image = selected.Capture(posToUse, Nothing, True, -1, status)
                         If status = NBiometricStatus.Ok AndAlso image IsNot Nothing Then
