@@ -367,7 +367,6 @@ Public Class ClusterClient
             received.DestroyPacket()
             CheckClusterStatusCode(result)
 
-            CheckClusterStatusCode(result)
             resultDelete = ClientPacket.CreateResultDelete(matchingTask.taskId)
 
             ' The return code of the delete request is not checked, so a failed cleanup does not
@@ -556,7 +555,7 @@ Public Class ClusterClient
                     ' Warning and ServerNotReady end it by throwing.
                     Select Case res
                         Case ClusterInsertDeleteResult.ServerNotReady
-                            Throw New SampleException(String.Format("Failed to complete insert task as server is not yet ready"))
+                            Throw New SampleException("Failed to complete insert task as server is not yet ready")
                         Case ClusterInsertDeleteResult.Pending
                             Thread.Sleep(100)
                         Case ClusterInsertDeleteResult.Error

@@ -68,7 +68,7 @@ Public Class MsSqlDatabaseConnection
 			Try
 				' The hash column gets a literal random number from 0 to 65534, so only the
 				' ID, the template and the additional values are parameters.
-				command.CommandText = String.Format("INSERT INTO {0} ({1}, {2}, {3}{4}) VALUES (@dbid, @template, {5}{6})", Table, IdColumnName, TemplateColumnName, HashColumnName, additionalColumns, (New Random()).[Next](65535), additionalValues)
+				command.CommandText = String.Format("INSERT INTO {0} ({1}, {2}, {3}{4}) VALUES (@dbid, @template, {5}{6})", Table, IdColumnName, TemplateColumnName, HashColumnName, additionalColumns, New Random().Next(65535), additionalValues)
 
 				Dim idParam = command.Parameters.Add("@dbid", SqlDbType.VarChar)
 				idParam.Value = templateId
@@ -183,7 +183,7 @@ Public Class MsSqlDatabaseConnection
 			Dim sql08 = conn.ServerVersion.Substring(0, 2) = "08"
 			' IIf evaluates both arguments, so both commands are constructed. Its result is
 			' Object, and DirectCast restores SqlCommand.
-			command = DirectCast(IIf((Not sql08), New SqlCommand("select name from sys.columns where object_id = (SELECT object_id FROM sys.tables where name = @tableName)", conn), New SqlCommand("select name from syscolumns where id = (SELECT id FROM sysobjects WHERE xtype='U' AND type='U' AND name = @tableName)", conn)), SqlCommand)
+			command = DirectCast(IIf(Not sql08, New SqlCommand("select name from sys.columns where object_id = (SELECT object_id FROM sys.tables where name = @tableName)", conn), New SqlCommand("select name from syscolumns where id = (SELECT id FROM sysobjects WHERE xtype='U' AND type='U' AND name = @tableName)", conn)), SqlCommand)
 			' If no table has this name, the subquery yields NULL and the returned list is
 			' empty.
 			command.Parameters.AddWithValue("@tableName", table)
@@ -225,7 +225,7 @@ Public Class MsSqlDatabaseConnection
 			conn.Open()
 
 			Dim sql08 = conn.ServerVersion.Substring(0, 2) = "08"
-			command = DirectCast(IIf((Not sql08), New SqlCommand("SELECT name FROM sys.tables", conn), New SqlCommand("SELECT name FROM sysobjects WHERE xtype='U' AND type='U'", conn)), SqlCommand)
+			command = DirectCast(IIf(Not sql08, New SqlCommand("SELECT name FROM sys.tables", conn), New SqlCommand("SELECT name FROM sysobjects WHERE xtype='U' AND type='U'", conn)), SqlCommand)
 			reader = command.ExecuteReader()
 			Dim tables As New List(Of String)()
 			If reader IsNot Nothing Then

@@ -70,7 +70,7 @@ Public Class MySqlDatabaseConnection
 				' The hash column gets a literal random number from 0 to 65534, not a
 				' parameter. Example: "INSERT INTO T (Id, Tpl, Hash, Name) VALUES (?dbid,
 				' ?template, 4711, ?additional0)".
-				command.CommandText = String.Format("INSERT INTO {0} ({1}, {2}, {3}{4}) VALUES (?dbid, ?template, {5}{6})", Table, IdColumnName, TemplateColumnName, HashColumnName, additionalColumns, (New Random()).[Next](65535), additionalValues)
+				command.CommandText = String.Format("INSERT INTO {0} ({1}, {2}, {3}{4}) VALUES (?dbid, ?template, {5}{6})", Table, IdColumnName, TemplateColumnName, HashColumnName, additionalColumns, New Random().Next(65535), additionalValues)
 
 				Dim idParam = command.Parameters.Add("?dbid", MySqlDbType.String)
 				idParam.Value = templateId

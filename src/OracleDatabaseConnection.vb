@@ -85,7 +85,7 @@ Public Class OracleDatabaseConnection
 				' Oracle folds the unquoted table name to upper case, while the three column
 				' names keep their case. Example: Table "persons" with IdColumnName "Id" gives
 				' INSERT INTO persons ("Id", ...).
-				command.CommandText = String.Format("INSERT INTO {0} (""{1}"", ""{2}"", ""{3}""{4}) VALUES (:dbid, :template, {5}{6})", Table, IdColumnName, TemplateColumnName, HashColumnName, additionalColumns, (New Random()).[Next](65535), additionalValues)
+				command.CommandText = String.Format("INSERT INTO {0} (""{1}"", ""{2}"", ""{3}""{4}) VALUES (:dbid, :template, {5}{6})", Table, IdColumnName, TemplateColumnName, HashColumnName, additionalColumns, New Random().Next(65535), additionalValues)
 
 				' Parameter names are given without the colon that marks them in the SQL text.
 				Dim idParam = command.Parameters.Add("dbid", OracleType.VarChar)

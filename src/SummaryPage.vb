@@ -356,14 +356,14 @@ Public Partial Class SummaryPage
     End Sub
 
     ' show record view in panel
-    Private Sub ViewRecord(ByVal [record] As AbstractBiometricRecord)
+    Private Sub ViewRecord(ByVal record As AbstractBiometricRecord)
 
         panelNView.Controls.Clear()
 
-        If [record] IsNot Nothing Then
+        If record IsNot Nothing Then
             ' The view is kept so that zoom changes can reach it. The zoom is applied at
             ' creation so a new view matches the slider.
-            _selectedView = [record].CreateView(panelNView)
+            _selectedView = record.CreateView(panelNView)
             Dim nView As NView = TryCast(_selectedView, NView)
             If nView IsNot Nothing Then
                 nView.Zoom = zoomSlider.ZoomValue

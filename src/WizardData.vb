@@ -261,7 +261,7 @@ Friend NotInheritable Class WizardData
 			If matchingTask.state = ClusterClient.MatchingTask.TaskState.Finished Then
 				' This line is appended without a line break and only for finished tasks.
 				' Pending or failed tasks show just their id and state.
-				If matchingTask.results Is Nothing OrElse (matchingTask.results IsNot Nothing AndAlso matchingTask.results.Length <= 0) Then
+				If matchingTask.results Is Nothing OrElse matchingTask.results.Length <= 0 Then
 					builder.Append("No matches found")
 				End If
 			End If

@@ -279,7 +279,7 @@ Public Class WizardForm
 	Public Function IndexOfPage(ByVal name As String) As Integer
 		Dim i As Integer
 
-		For i = 0 To _pages.Count - 1 Step 1
+		For i = 0 To _pages.Count - 1
 			' Matches the control Name, not PageName.
 			If _pages(i).Name = name Then Return i
 		Next

@@ -81,7 +81,7 @@ Partial Public Class WizardPage
 #Region "Private methods"
 
 	Private Sub WizardPage_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
-		If Me.Visible = True Then
+		If Me.Visible Then
 			' Each visibility change raises exactly one of the two events.
 			RaiseEvent PageOpened(Me, PrevPageCancelClicked)
 		Else

@@ -408,7 +408,7 @@ Public Partial Class AddFacesPage
         CancelCapture()
         ' The worker reads _camera, so it must finish before _camera is replaced. DoEvents lets
         ' RunWorkerCompleted run while this waits.
-        While [IsCapturing]
+        While IsCapturing
             Thread.Sleep(50)
             Application.DoEvents()
         End While
@@ -466,7 +466,7 @@ Public Partial Class AddFacesPage
     ''' </summary>
     Private Sub AddFacesPage_PageClosed(ByVal page As WizardPage) Handles Me.PageClosed
         CancelCapture()
-        While [IsCapturing]
+        While IsCapturing
             Thread.Sleep(50)
             Application.DoEvents()
         End While
@@ -535,7 +535,7 @@ Public Partial Class AddFacesPage
     ''' check.
     ''' </summary>
     Private Sub CancelCapture()
-        If [IsCapturing] Then
+        If IsCapturing Then
             backgroundWorker.CancelAsync()
         End If
     End Sub
@@ -609,7 +609,7 @@ Public Partial Class AddFacesPage
         Else
             Dim prevImage As Bitmap = nlView.Image
             nlView.Image = image
-            If (prevImage IsNot Nothing) AndAlso (Not prevImage Is image) Then
+            If prevImage IsNot Nothing AndAlso prevImage IsNot image Then
                 prevImage.Dispose()
             End If
             nlView.DetectionDetails = details
@@ -629,7 +629,7 @@ Public Partial Class AddFacesPage
             ElseIf details IsNot Nothing Then
                 lblStatus.Text = String.Format("Template created. Live view: {0} face(s) detected.", details.Length)
             Else
-                lblStatus.Text = String.Format("Template created.")
+                lblStatus.Text = "Template created."
             End If
 
             Select Case status
@@ -737,7 +737,7 @@ Public Partial Class AddFacesPage
         End Try
     End Sub
 
-    Private ReadOnly Property [IsCapturing]() As Boolean
+    Private ReadOnly Property IsCapturing() As Boolean
         Get
             Return backgroundWorker.IsBusy
         End Get

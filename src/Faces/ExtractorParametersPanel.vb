@@ -97,7 +97,7 @@ Partial Public Class ExtractorParametersPanel
 
 	Private Property EnrollTemplateSize() As NleTemplateSize
 		Get
-			Dim item As Wrapper(Of NleTemplateSize) = CType((cbEnrollTemplateSize.SelectedItem), Wrapper(Of NleTemplateSize))
+			Dim item As Wrapper(Of NleTemplateSize) = CType(cbEnrollTemplateSize.SelectedItem, Wrapper(Of NleTemplateSize))
 			Return item.Value
 		End Get
 		Set(ByVal value As NleTemplateSize)
@@ -107,7 +107,7 @@ Partial Public Class ExtractorParametersPanel
 
 	Private Property IdentificationTemplateSize() As NleTemplateSize
 		Get
-			Dim item As Wrapper(Of NleTemplateSize) = CType((cbIdentificationTemplateSize.SelectedItem), Wrapper(Of NleTemplateSize))
+			Dim item As Wrapper(Of NleTemplateSize) = CType(cbIdentificationTemplateSize.SelectedItem, Wrapper(Of NleTemplateSize))
 			Return item.Value
 		End Get
 		Set(ByVal value As NleTemplateSize)

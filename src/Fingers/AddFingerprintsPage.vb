@@ -445,7 +445,7 @@ Partial Public Class AddFingerprintsPage
 			Return False
 		End If
 		If _currentScenario = Scenario.RolledPlusSlaps OrElse _currentScenario = Scenario.RolledPlusSlaps2Thumbs Then
-			Return Not (currentFinger.Owner Is fSelector.Slaps)
+			Return currentFinger.Owner IsNot fSelector.Slaps
 		ElseIf _currentScenario = Scenario.AllRolledFingers OrElse _currentScenario = Scenario.RolledFinger Then
 			Return True
 		End If
@@ -747,7 +747,7 @@ Partial Public Class AddFingerprintsPage
 		If cbImpression.InvokeRequired Then
 			Dim getImpression As GetSelectedImpressionDel = AddressOf GetSelectedImpression
 			Dim res = cbImpression.BeginInvoke(getImpression)
-			Return CType((cbImpression.EndInvoke(res)), NFImpressionType)
+			Return CType(cbImpression.EndInvoke(res), NFImpressionType)
 		Else
 			Dim impression As NFImpressionType = NFImpressionType.Unknown
 			If cbImpression.SelectedItem IsNot Nothing Then
@@ -769,8 +769,8 @@ Partial Public Class AddFingerprintsPage
 				Dim selectedImpression As Wrapper(Of NFImpressionType)
 				' The current choice is kept only if its rolled flag matches roll. Otherwise the
 				' nonlive-scan type of that kind is used.
-				If currentImpression Is Nothing OrElse currentImpression IsNot Nothing AndAlso NBiometricTypes.IsImpressionTypeRolled(currentImpression.Value) <> roll Then
-					selectedImpression = CType((IIf(roll, Tools.WrapNFImpressionType(NFImpressionType.NonliveScanRolled), Tools.WrapNFImpressionType(NFImpressionType.NonliveScanPlain))), Wrapper(Of NFImpressionType))
+				If currentImpression Is Nothing OrElse NBiometricTypes.IsImpressionTypeRolled(currentImpression.Value) <> roll Then
+					selectedImpression = CType(IIf(roll, Tools.WrapNFImpressionType(NFImpressionType.NonliveScanRolled), Tools.WrapNFImpressionType(NFImpressionType.NonliveScanPlain)), Wrapper(Of NFImpressionType))
 				Else
 					selectedImpression = currentImpression
 				End If
@@ -783,7 +783,7 @@ Partial Public Class AddFingerprintsPage
 				If cbImpression.Items.Contains(selectedImpression) Then
 					cbImpression.SelectedItem = selectedImpression
 				Else
-					cbImpression.SelectedItem = Tools.WrapNFImpressionType((NFImpressionType.NonliveScanRolled))
+					cbImpression.SelectedItem = Tools.WrapNFImpressionType(NFImpressionType.NonliveScanRolled)
 				End If
 			Else
 				' With a scanner, the list holds only the one type GetImpressionType picks for
@@ -1044,9 +1044,9 @@ Partial Public Class AddFingerprintsPage
 		Dim res As NFRecord = _extractor.Extract(image, position, impression, status)
 		If status <> NfeExtractionStatus.TemplateCreated Then
 			If status = NfeExtractionStatus.TooFewMinutiae Then
-				Throw New SampleException(String.Format("Template extraction failed. Reason - too few minutiae." & vbLf & "Please use fingerprint image with better quality or change minimal minutia count in Settings->Extraction->Fingerprints->Minimal minutia count"))
+				Throw New SampleException("Template extraction failed. Reason - too few minutiae." & vbLf & "Please use fingerprint image with better quality or change minimal minutia count in Settings->Extraction->Fingerprints->Minimal minutia count")
 			ElseIf status = NfeExtractionStatus.QualityCheckFailed Then
-				Throw New SampleException(String.Format("Template extraction failed. Reason - quality check failed." & vbLf & "Please use fingerprint image with better quality or adjust quality threshold in Settings->Extraction->Fingerprints->Quality threshold"))
+				Throw New SampleException("Template extraction failed. Reason - quality check failed." & vbLf & "Please use fingerprint image with better quality or adjust quality threshold in Settings->Extraction->Fingerprints->Quality threshold")
 			Else
 				Throw New SampleException(String.Format("Template extraction failed: {0}", status))
 			End If

@@ -7,7 +7,6 @@ Namespace Fingers
     ''' OnChange only when the value changes, a handler is attached and FireEvents is True.
     ''' </summary>
     Public Class Finger
-        Inherits Object
 
 #Region "Private members"
 
@@ -62,7 +61,7 @@ Namespace Fingers
                     Me.Record = Nothing
                     Me.Selected = False
                     Me._isAmputated = True
-                    If (Not (Me.OnChangeEvent Is Nothing)) Then
+                    If Me.OnChangeEvent IsNot Nothing Then
                         If (Me._fireEvents) Then
                             RaiseEvent OnChange(Me, StateArgs.Amputated)
                         End If
@@ -70,7 +69,7 @@ Namespace Fingers
                 Else
                     ' Un-amputating restores nothing: the selection and record stay cleared.
                     Me._isAmputated = Value
-                    If (Not (Me.OnChangeEvent Is Nothing)) Then
+                    If Me.OnChangeEvent IsNot Nothing Then
                         If (Me._fireEvents) Then
                             RaiseEvent OnChange(Me, StateArgs.NotAmputated)
                         End If
@@ -89,13 +88,13 @@ Namespace Fingers
                 If (Me._isAmputated) Then
                     Return
                 End If
-                If (Not (Me._isSelected = Value)) Then
+                If Me._isSelected <> Value Then
                     Me._isSelected = Value
-                    If (Not (Me.OnChangeEvent Is Nothing)) Then
+                    If Me.OnChangeEvent IsNot Nothing Then
                         If (Me._fireEvents) Then
                             ' Selection changes in both directions are reported with
                             ' StateArgs.Empty.
-                            RaiseEvent OnChange(Me, StateArgs.[Empty])
+                            RaiseEvent OnChange(Me, StateArgs.Empty)
                         End If
                     End If
                 End If
@@ -106,15 +105,15 @@ Namespace Fingers
             Get
                 ' Enrolment is derived from _record. _isEnrolled only decides whether the setter
                 ' raises OnChange.
-                Return Not (Me._record Is Nothing)
+                Return Me._record IsNot Nothing
             End Get
             Protected Set
-                If (Not (Me._isEnrolled = Value)) Then
-                    If (Not (Me.OnChangeEvent Is Nothing)) Then
+                If Me._isEnrolled <> Value Then
+                    If Me.OnChangeEvent IsNot Nothing Then
                         If (Me._fireEvents) Then
                             ' Raised before _isEnrolled is updated. IsEnrolled already reflects
                             ' the new record here because the Record setter stores it first.
-                            RaiseEvent OnChange(Me, StateArgs.[Empty])
+                            RaiseEvent OnChange(Me, StateArgs.Empty)
                         End If
                     End If
                     Me._isEnrolled = Value
@@ -130,9 +129,9 @@ Namespace Fingers
                 If (Me._isAmputated) Then
                     Return
                 End If
-                If (Not (Me._isHighlighted = Value)) Then
+                If Me._isHighlighted <> Value Then
                     Me._isHighlighted = Value
-                    If (Not (Me.OnChangeEvent Is Nothing)) Then
+                    If Me.OnChangeEvent IsNot Nothing Then
                         If (Me._fireEvents) Then
                             RaiseEvent OnChange(Me, StateArgs.Highlight)
                         End If
@@ -149,7 +148,7 @@ Namespace Fingers
                 ' A non-null record also selects the finger unless it is amputated. Clearing the
                 ' record leaves the selection as it is.
                 Me._record = Value
-                If (Not (Value Is Nothing)) Then
+                If Value IsNot Nothing Then
                     Me.Selected = True
                     Me.IsEnrolled = True
                 Else

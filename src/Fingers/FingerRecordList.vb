@@ -16,7 +16,7 @@ Namespace Fingers
 
 #Region "Private types"
 
-		Private Delegate Sub AddRecordDel(ByVal [record] As FingerRecord)
+		Private Delegate Sub AddRecordDel(ByVal record As FingerRecord)
 		Private Delegate Function GetRecordsDel() As FingerRecord()
 #End Region
 
@@ -51,7 +51,7 @@ Namespace Fingers
 				' loses its sub-entries.
 				If multiRecord.SegmentedFingers.Count = 1 Then
 					selected.Parent.Tag = multiRecord.SegmentedFingers(0)
-					selected.Parent.[Text] = multiRecord.SegmentedFingers(0).ToString()
+					selected.Parent.Text = multiRecord.SegmentedFingers(0).ToString()
 					selected.Parent.Nodes.Clear()
 					Return
 				End If
@@ -145,23 +145,23 @@ Namespace Fingers
 
 #Region "Public methods"
 
-		Public Sub AddFingerRecord(ByVal [record] As FingerRecord)
+		Public Sub AddFingerRecord(ByVal record As FingerRecord)
 			If treeView.InvokeRequired Then
 				Dim addRec As New AddRecordDel(AddressOf AddFingerRecord)
 				' BeginInvoke does not wait, so the record appears in the tree only after the UI
 				' thread runs this method.
-				treeView.BeginInvoke(addRec, New Object() {[record]})
+				treeView.BeginInvoke(addRec, New Object() {record})
 			Else
-				Dim node As New TreeNode([record].ToString(), 0, 0)
-				If TypeOf [record] Is SegmentedFingerRecord Then
-					For Each rec As FingerRecord In DirectCast([record], SegmentedFingerRecord).SegmentedFingers
+				Dim node As New TreeNode(record.ToString(), 0, 0)
+				If TypeOf record Is SegmentedFingerRecord Then
+					For Each rec As FingerRecord In DirectCast(record, SegmentedFingerRecord).SegmentedFingers
 						Dim subNode As New TreeNode(rec.ToString())
 						subNode.Tag = rec
 						node.Nodes.Add(subNode)
 					Next
 				End If
 				treeView.Nodes.Add(node)
-				node.Tag = [record]
+				node.Tag = record
 			End If
 		End Sub
 

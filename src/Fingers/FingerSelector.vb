@@ -1362,7 +1362,7 @@ Partial Public Class FingerSelector
 		Next nfpos
 		' ParsePosition turns thumbs into Thumb, never ThumbEx. So in a slap mode the slap thumb
 		' shape is added here whenever any thumb is allowed.
-		If ((_mode) And SelectorCtrlMode.Slaps) = SelectorCtrlMode.Slaps AndAlso (_allowedNFPositions.Contains(NFPosition.LeftThumb) OrElse _allowedNFPositions.Contains(NFPosition.RightThumb) OrElse _allowedNFPositions.Contains(NFPosition.PlainThumbs)) Then
+		If (_mode And SelectorCtrlMode.Slaps) = SelectorCtrlMode.Slaps AndAlso (_allowedNFPositions.Contains(NFPosition.LeftThumb) OrElse _allowedNFPositions.Contains(NFPosition.RightThumb) OrElse _allowedNFPositions.Contains(NFPosition.PlainThumbs)) Then
 			_allowedPositions.Add(PositionEx.ThumbEx)
 		End If
 	End Sub
@@ -1370,17 +1370,17 @@ Partial Public Class FingerSelector
 
 	Private Sub SetAllowedPositions(ByVal mode As SelectorCtrlMode)
 		_allowedNFPositions.Clear()
-		If ((mode) And SelectorCtrlMode.Fingers) = SelectorCtrlMode.Fingers Then
+		If (mode And SelectorCtrlMode.Fingers) = SelectorCtrlMode.Fingers Then
 			_allowedNFPositions.AddRange(FingerPositions)
 		End If
-		If ((mode) And SelectorCtrlMode.Palms) = SelectorCtrlMode.Palms Then
+		If (mode And SelectorCtrlMode.Palms) = SelectorCtrlMode.Palms Then
 			_allowedNFPositions.AddRange(PalmPositions)
 		End If
 		' Only one slap list is ever added. The separate-thumbs test comes first, so it wins when
 		' both match.
-		If ((mode) And SelectorCtrlMode.SlapsSeparateThumbs) = SelectorCtrlMode.SlapsSeparateThumbs Then
+		If (mode And SelectorCtrlMode.SlapsSeparateThumbs) = SelectorCtrlMode.SlapsSeparateThumbs Then
 			_allowedNFPositions.AddRange(Slaps2ThumbsPositions)
-		ElseIf ((mode) And SelectorCtrlMode.Slaps) = SelectorCtrlMode.Slaps Then
+		ElseIf (mode And SelectorCtrlMode.Slaps) = SelectorCtrlMode.Slaps Then
 			_allowedNFPositions.AddRange(SlapsPositions)
 		End If
 	End Sub
@@ -1392,7 +1392,7 @@ Partial Public Class FingerSelector
 		' Palm mode builds only the allowed palm items. Every other mode always builds all ten
 		' fingers and the slap items, because finger_OnChange and GetSlapItem look each up from
 		' the other.
-		If ((mode) And SelectorCtrlMode.Palms) = SelectorCtrlMode.Palms Then
+		If (mode And SelectorCtrlMode.Palms) = SelectorCtrlMode.Palms Then
 			For Each pos As NFPosition In PalmPositions
 				If _allowedNFPositions.Contains(pos) Then
 					Dim p As New Palm(pos)
@@ -1406,7 +1406,7 @@ Partial Public Class FingerSelector
 				AddHandler f.OnChange, AddressOf finger_OnChange
 				_fingers.AddInternal(f)
 			Next pos
-			Dim posses() As NFPosition = CType(IIf(((mode) And SelectorCtrlMode.SeparateThumbs) = SelectorCtrlMode.SeparateThumbs, Slaps2ThumbsPositions, SlapsPositions), NFPosition())
+			Dim posses() As NFPosition = CType(IIf((mode And SelectorCtrlMode.SeparateThumbs) = SelectorCtrlMode.SeparateThumbs, Slaps2ThumbsPositions, SlapsPositions), NFPosition())
 			For Each pos As NFPosition In posses
 				Dim f As Finger = Nothing
 				' With separate thumbs, each thumb is a single Finger; the four-finger slaps and
@@ -1532,7 +1532,7 @@ Partial Public Class FingerSelector
 			If HandComponent.PositionIsSlap(position) Then
 				' Without separate thumbs, the ThumbEx shapes on both hands stand for the one
 				' PlainThumbs item.
-				If position = PositionEx.ThumbEx AndAlso Not ((_mode) And SelectorCtrlMode.SeparateThumbs) = SelectorCtrlMode.SeparateThumbs Then
+				If position = PositionEx.ThumbEx AndAlso Not (_mode And SelectorCtrlMode.SeparateThumbs) = SelectorCtrlMode.SeparateThumbs Then
 					Return _slaps(NFPosition.PlainThumbs)
 				End If
 				Return _slaps(fposition)
@@ -1548,7 +1548,7 @@ Partial Public Class FingerSelector
 		End If
 		' In finger modes, a single finger wins over the slap it overlaps. Otherwise the first hit
 		' wins, which after SortPalmPositions is the first palm area in priority order.
-		If ((_mode) And SelectorCtrlMode.Fingers) = SelectorCtrlMode.Fingers Then
+		If (_mode And SelectorCtrlMode.Fingers) = SelectorCtrlMode.Fingers Then
 			For Each pos As PositionEx In positions
 				If HandComponent.PositionIsFingerprint(pos) Then
 					Return pos
@@ -1848,12 +1848,12 @@ Partial Public Class FingerSelector
 	Private Sub FillFinger(ByVal finger As Finger)
 		' Slap items are painted only in slap modes, single fingers only in finger modes, and
 		' palms only in palm mode. Items outside the mode leave their shapes as they are.
-		If finger.Owner Is _slaps AndAlso ((_mode) And SelectorCtrlMode.Slaps) = SelectorCtrlMode.Slaps Then
+		If finger.Owner Is _slaps AndAlso (_mode And SelectorCtrlMode.Slaps) = SelectorCtrlMode.Slaps Then
 			FillFingerEx(finger)
 			Return
 		End If
 
-		If (finger.Owner Is _fingers AndAlso ((_mode) And SelectorCtrlMode.Fingers) = SelectorCtrlMode.Fingers) OrElse (finger.Owner Is _palms AndAlso ((_mode) And SelectorCtrlMode.Palms) = SelectorCtrlMode.Palms) Then
+		If (finger.Owner Is _fingers AndAlso (_mode And SelectorCtrlMode.Fingers) = SelectorCtrlMode.Fingers) OrElse (finger.Owner Is _palms AndAlso (_mode And SelectorCtrlMode.Palms) = SelectorCtrlMode.Palms) Then
 			Dim fill As Boolean
 			Dim fillColor As Color = GetFillColor(finger, fill)
 			Dim position As PositionEx = HandComponent.ParsePosition(finger.Position)
@@ -1867,7 +1867,7 @@ Partial Public Class FingerSelector
 		' With separate thumbs, a thumb belongs to its own slap item, otherwise to the shared
 		' PlainThumbs item. Every other finger belongs to the four-finger slap of its side.
 		If position = NFPosition.LeftThumb OrElse position = NFPosition.RightThumb Then
-			If ((_mode) And SelectorCtrlMode.SeparateThumbs) = SelectorCtrlMode.SeparateThumbs Then
+			If (_mode And SelectorCtrlMode.SeparateThumbs) = SelectorCtrlMode.SeparateThumbs Then
 				Return _slaps(position)
 			Else
 				Return _slaps(NFPosition.PlainThumbs)

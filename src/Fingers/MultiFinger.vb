@@ -35,7 +35,7 @@ Namespace Fingers
 					Return Me._amputated
 				End Get
 				Set
-					If (Not Value = Me._amputated) Then
+					If Value <> Me._amputated Then
 						Me._amputated = Value
 						Me._owner.stateChanged(Me)
 					End If
@@ -97,7 +97,7 @@ Namespace Fingers
 					End If
 				Next
 				' Nothing rather than an empty array when no inner finger is amputated.
-				Return CType(IIf((amputatedPositions.Count = 0), Nothing, amputatedPositions.ToArray()), NFPosition())
+				Return CType(IIf(amputatedPositions.Count = 0, Nothing, amputatedPositions.ToArray()), NFPosition())
 			End Get
 		End Property
 
@@ -108,7 +108,7 @@ Namespace Fingers
 			Set
 				' Inner fingers are set first. Their notifications usually switch the base state
 				' already, so the final assignment is then a no-op.
-				If (Not Amputated = Value) Then
+				If Amputated <> Value Then
 					For Each inner As InnerFinger In Me._innerFingers.Values
 						inner.Amputated = Value
 					Next
@@ -161,7 +161,7 @@ Namespace Fingers
 			' Only the two four-finger positions and the thumbs position get inner fingers. For
 			' any other position _innerFingers stays Nothing, so the members that read it require
 			' one of these three.
-			If (Not (list Is Nothing)) Then
+			If list IsNot Nothing Then
 				Me._innerFingers = New Dictionary(Of NFPosition, InnerFinger)()
 				Dim pos As NFPosition
 				For Each pos In list

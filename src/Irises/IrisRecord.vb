@@ -60,7 +60,7 @@ Public Class IrisRecord
     End Function
 
     Public Overrides Function ToString() As String
-        Return String.Format("Iris")
+        Return "Iris"
     End Function
 
     Public Overrides Sub Dispose()

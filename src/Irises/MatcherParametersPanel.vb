@@ -127,7 +127,7 @@ Partial Public Class MatcherParametersPanel
             LoadSettings()
         Else
             ' Without the local matcher, values are stored as entered and no matcher checks them.
-            Dim appSettings As Settings = Global.Neurotec.Samples.Irises.Settings.Default
+            Dim appSettings As Settings = Settings.Default
             appSettings.MatcherSpeed = MatcherSpeed
             appSettings.MatcherThreshold = MatcherThreshold
             appSettings.MatcherMaxRotation = MatcherMaxRotation
@@ -150,7 +150,7 @@ Partial Public Class MatcherParametersPanel
             nudMinMatchedIrisCount.Value = matcher.IrisesMinMatchedCount
             MatcherMinMatchedIrisCountThreshold = matcher.IrisesMinMatchedCountThreshold
         Else
-            Dim appSettings As Settings = Global.Neurotec.Samples.Irises.Settings.Default
+            Dim appSettings As Settings = Settings.Default
             ' Defaults go in first, so a stored value that cannot be read or applied silently
             ' leaves its default in place.
             LoadDefaultSettings()

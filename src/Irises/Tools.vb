@@ -18,7 +18,7 @@ Friend Class Tools
     End Property
 
     Public Shared Sub LoadExtractorSettings()
-        Dim appSettings As Settings = Global.Neurotec.Samples.Irises.Settings.Default
+        Dim appSettings As Settings = Settings.Default
         With Extractor
             ' Each option is applied on its own, so a missing or rejected value keeps the
             ' extractor's current one without any report.
@@ -46,7 +46,7 @@ Friend Class Tools
     End Sub
 
     Public Shared Sub SaveExtractorSettings()
-        Dim appSettings As Settings = Global.Neurotec.Samples.Irises.Settings.Default
+        Dim appSettings As Settings = Settings.Default
         With Extractor
             ' Stores the extractor's present values, which may differ from what was last loaded.
             appSettings.ExtractorDeinterlace = .Deinterlace
@@ -59,7 +59,7 @@ Friend Class Tools
     End Sub
 
     Public Shared Sub LoadMatcherSettings(ByVal matcher As NMatcher)
-        Dim appSettings As Settings = Global.Neurotec.Samples.Irises.Settings.Default
+        Dim appSettings As Settings = Settings.Default
         ' As with the extractor, a setting that fails to read or apply leaves the matcher's own
         ' value in place.
         Try
@@ -85,7 +85,7 @@ Friend Class Tools
     End Sub
 
     Public Shared Sub SaveMatcherSettings(ByVal matcher As NMatcher)
-        Dim appSettings As Settings = Global.Neurotec.Samples.Irises.Settings.Default
+        Dim appSettings As Settings = Settings.Default
         ' Reads back from the matcher, so the stored values are the ones it accepted; the panel
         ' relies on this after setting values that may be rejected.
         appSettings.MatcherSpeed = matcher.IrisesMatchingSpeed

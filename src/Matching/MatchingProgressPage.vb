@@ -21,7 +21,7 @@ Partial Public Class MatchingProgressPage
         If Me.InvokeRequired Then
             Me.BeginInvoke(New IdentificationFinishedDelegate(AddressOf IdentificationFinished))
         Else
-            MyBase._wizard.ShowNext()
+            _wizard.ShowNext()
         End If
     End Sub
 

@@ -255,13 +255,13 @@ Partial Public Class AddPalmsPage
     End Sub
 
     Private Sub ListAllDevices()
-        '' Add all devices
+        ' Add all devices
         cbScanners.Items.Clear()
         For Each device As NDevice In _devMan.Devices
             cbScanners.Items.Add(device)
         Next
 
-        '' Select first device by default
+        ' Select first device by default
         If cbScanners.Items.Count > 0 Then
             cbScanners.SelectedIndex = 0
         End If

@@ -13,7 +13,7 @@ Namespace Voices
 
 		Public Class Phrase
 
-			Public ReadOnly [Id] As Integer
+			Public ReadOnly Id As Integer
 			Public ReadOnly [String] As String
 
 			Public Sub New(ByVal phraseId As Integer, ByVal text As String)
@@ -45,7 +45,7 @@ Namespace Voices
 		''' </summary>
 		Private Shared _lastSelectedMic As String = String.Empty
 
-		Private Delegate Sub SetSoundSampleToViewDelegate(ByVal phraseText As String, ByVal soundLevel As Double, ByVal extractionStatus As NseExtractionStatus, ByVal [record] As NSRecord)
+		Private Delegate Sub SetSoundSampleToViewDelegate(ByVal phraseText As String, ByVal soundLevel As Double, ByVal extractionStatus As NseExtractionStatus, ByVal record As NSRecord)
 
 		Private ReadOnly _extractor As NSExtractor
 		Private ReadOnly _deviceManager As NDeviceManager
@@ -569,9 +569,9 @@ Namespace Voices
 		''' Called from the worker. BeginInvoke posts the update to the UI thread without making the
 		''' worker wait.
 		''' </summary>
-		Private Sub SetSoundSampleToView(ByVal phraseText As String, ByVal soundLevel As Double, ByVal extractionStatus As NseExtractionStatus, ByVal [record] As NSRecord)
+		Private Sub SetSoundSampleToView(ByVal phraseText As String, ByVal soundLevel As Double, ByVal extractionStatus As NseExtractionStatus, ByVal record As NSRecord)
 			If Me.InvokeRequired Then
-				BeginInvoke(New SetSoundSampleToViewDelegate(AddressOf SetSoundSampleToView), phraseText, soundLevel, extractionStatus, [record])
+				BeginInvoke(New SetSoundSampleToViewDelegate(AddressOf SetSoundSampleToView), phraseText, soundLevel, extractionStatus, record)
 				Return
 			End If
 
@@ -596,7 +596,7 @@ Namespace Voices
 				lblTimeLeft.Text = "0 seconds"
 				timer.Enabled = False
 				If extractionStatus = NseExtractionStatus.TemplateCreated Then
-					_newRecord = New VoiceRecord(phraseText, [record])
+					_newRecord = New VoiceRecord(phraseText, record)
 				End If
 			End If
 			' Once a template exists, this text replaces the status on every later update until a

@@ -57,7 +57,7 @@ Public Class VoiceRecord
     End Function
 
 	Public Overrides Function ToString() As String
-		Return String.Format("Voice")
+		Return "Voice"
 	End Function
 
 	''' <summary>
