@@ -179,7 +179,7 @@ Public Class ClusterClient
         Catch ex As Exception
             ' Enrollment errors keep the full exception text, including the stack trace;
             ' DeleteTemplate keeps only the message.
-            Throw New Exception(("Person enrollment was not completed." & vbCrLf & "Reason: ") + ex.ToString())
+            Throw New Exception("Person enrollment was not completed." & vbCrLf & "Reason: " & ex.ToString())
         End Try
     End Sub
 
@@ -188,7 +188,7 @@ Public Class ClusterClient
         Try
             _dbConnection.DeleteTemplates(ids)
         Catch ex As Exception
-            Throw New Exception(("There was an error deleting templates." & vbCrLf & "Reason: ") + ex.Message)
+            Throw New Exception("There was an error deleting templates." & vbCrLf & "Reason: " & ex.Message)
         End Try
     End Sub
 

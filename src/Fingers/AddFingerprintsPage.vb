@@ -1030,7 +1030,7 @@ Partial Public Class AddFingerprintsPage
 		For i As Integer = 0 To segments.Length - 1
 			' The clones keep an original copy of each segment apart from the image passed to
 			' extraction.
-			origImages.Add(CType(images(i).Clone(), Neurotec.Images.NImage))
+			origImages.Add(CType(images(i).Clone(), NImage))
 		Next i
 		context.SegmentedOriginalImages = origImages.ToArray()
 	End Sub
@@ -1070,7 +1070,7 @@ Partial Public Class AddFingerprintsPage
 			e.Result = context
 		Else
 			SegmentateImage(context)
-			Dim recs(context.Segments.Length - 1) As Neurotec.Biometrics.NFRecord
+			Dim recs(context.Segments.Length - 1) As NFRecord
 			Dim i As Integer = 0
 			Try
 				' i is declared outside the loop so the error message can name the segment that
@@ -1291,7 +1291,7 @@ Partial Public Class AddFingerprintsPage
 
 			' Extraction gets a clone, and the uncloned image is kept as the record's original.
 			Dim context = New ExtractTaskContext With {
-				.Image = CType(image.Clone(), Neurotec.Images.NGrayscaleImage),
+				.Image = CType(image.Clone(), NGrayscaleImage),
 				.Position = NFPosition.Unknown,
 				.Impression = impression
 			}
@@ -1602,7 +1602,7 @@ Partial Public Class AddFingerprintsPage
 						Continue For
 					End If
 					Dim rolledFinger As NFRecord = context.Records(0)
-					Dim plainFinger As Neurotec.Biometrics.NFRecord = slapSegment.Template
+					Dim plainFinger As NFRecord = slapSegment.Template
 					Dim details As NMatchingDetails = Nothing
 					' A score of 0 from Verify is taken to mean "not the same finger".
 					If _localMatcher.Verify(rolledFinger.Save(), plainFinger.Save(), details) = 0 Then
